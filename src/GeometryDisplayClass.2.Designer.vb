@@ -1,0 +1,56 @@
+Partial Class GeometryDisplayClass
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents RearModelTitle As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents StartAreaUnitLabel As System.Windows.Forms.Label
+    Friend WithEvents EndAreaUnitLabel As System.Windows.Forms.Label
+    Friend WithEvents LengthUnitLabel As System.Windows.Forms.Label
+    Friend WithEvents LengthBox As System.Windows.Forms.TextBox
+    Friend WithEvents EndAreaBox As System.Windows.Forms.TextBox
+    Friend WithEvents StartAreaBox As System.Windows.Forms.TextBox
+    Friend WithEvents ElementTitleLabel As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents TaperRatioBox As System.Windows.Forms.TextBox
+    Friend WithEvents StartAreaCheck As System.Windows.Forms.CheckBox
+    Friend WithEvents EndAreaCheck As System.Windows.Forms.CheckBox
+    Friend WithEvents TaperRatioCheck As System.Windows.Forms.CheckBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents AngleBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents EnclosureDepthLabel As System.Windows.Forms.Label
+    Friend WithEvents EnclosureVolumeLabel As System.Windows.Forms.Label
+    Friend WithEvents TotalLengthLabel As System.Windows.Forms.Label
+    Friend WithEvents VolumeLabel As System.Windows.Forms.Label
+    Friend WithEvents LengthLabel As System.Windows.Forms.Label
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents ToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripRunButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents TaperTypeBox As System.Windows.Forms.ComboBox
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents StuffingBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents ElementVolumeLabel As System.Windows.Forms.Label
+    Friend WithEvents ElementVolumeUnitLabel As System.Windows.Forms.Label
+    Friend WithEvents AutoUpdateButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents GeometryDisplayBox As System.Windows.Forms.PictureBox
+    Friend WithEvents CollapseButton As System.Windows.Forms.Button
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripFrontButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripRearButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents FrontModelTitle As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents VolumeLabel1 As System.Windows.Forms.Label
+    Friend WithEvents LengthLabel1 As System.Windows.Forms.Label
+    Friend WithEvents EnclosureVolumeLabel1 As System.Windows.Forms.Label
+    Friend WithEvents TotalLengthLabel1 As System.Windows.Forms.Label
+End Class
