@@ -442,11 +442,11 @@ Partial Public Class GeometryDisplayClass
     ''' <summary>
     ''' Focus changes rebuild the whole image, including the selection and handles.
     ''' </summary>
-    Private Sub GeometryDisplayClass_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub GeometryDisplayClass_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
         UpdateImage()
     End Sub
 
-    Private Sub GeometryDisplayBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub GeometryDisplayBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles GeometryDisplayBox.LostFocus
         UpdateImage()
     End Sub
 

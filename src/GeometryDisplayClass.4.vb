@@ -19,7 +19,7 @@ Partial Public Class GeometryDisplayClass
 
         If HandleInfo.Bool Then
             Select Case HandleInfo.HandleType
-                Case HandleType.AreaLengthHandle
+                Case HandleType.Rotate
                     If e.Button = MouseButtons.Left Then
                         HandleInfo.BoolClick = True
                         ' Records the element under the handle when the drag begins.
@@ -27,7 +27,7 @@ Partial Public Class GeometryDisplayClass
                         MouseStartLocation = e.Location
                         GeometryDisplayBox.Cursor = Cursors.Hand
                     End If
-                Case HandleType.LineLengthHandle
+                Case HandleType.Length
                     If e.Button = MouseButtons.Left Then
                         HandleInfo.BoolClick = True
                         OriginalElement = CType(SelectedNode.Tag, TLElement)
@@ -35,7 +35,7 @@ Partial Public Class GeometryDisplayClass
 
                         GeometryDisplayBox.Cursor = getLengthCursor(SelectedNode)
                     End If
-                Case HandleType.AreaMoveHandle
+                Case HandleType.StartArea
                     If e.Button = MouseButtons.Left Then
                         HandleInfo.BoolClick = True
                         OriginalElement = CType(SelectedNode.Tag, TLElement)
@@ -60,7 +60,7 @@ Partial Public Class GeometryDisplayClass
 
                         GeometryDisplayBox.Cursor = getAreaCursor(SelectedNode)
                     End If
-                Case HandleType.LineMoveHandle
+                Case HandleType.EndArea
                     If e.Button = MouseButtons.Left Then
                         HandleInfo.BoolClick = True
                         OriginalElement = CType(SelectedNode.Tag, TLElement)
@@ -71,7 +71,7 @@ Partial Public Class GeometryDisplayClass
 
                         GeometryDisplayBox.Cursor = getAreaCursor(SelectedNode)
                     End If
-                Case HandleType.SplitMergeHandle
+                Case HandleType.SplitRight
                     If e.Button = MouseButtons.Left Then
                         HandleInfo.BoolClick = True
                         OriginalElement = CType(SelectedNode.Tag, TLElement)
@@ -82,7 +82,7 @@ Partial Public Class GeometryDisplayClass
 
                         GeometryDisplayBox.Cursor = getSplitCursor(SelectedNode)
                     End If
-                Case HandleType.SplitMergeLineHandle
+                Case HandleType.SplitLeft
                     If e.Button = MouseButtons.Left Then
                         HandleInfo.BoolClick = True
                         OriginalElement = CType(SelectedNode.Tag, TLElement)
@@ -93,7 +93,7 @@ Partial Public Class GeometryDisplayClass
 
                         GeometryDisplayBox.Cursor = getSplitCursor(SelectedNode)
                     End If
-                Case HandleType.DriverHandle
+                Case HandleType.Driver
                     If e.Button = MouseButtons.Left Then
                         HandleInfo.BoolClick = True
                         MouseStartLocation = e.Location
@@ -109,7 +109,7 @@ Partial Public Class GeometryDisplayClass
                             tempLength += CType(rearNode.Tag, TLElement).Length
                         Next
                     End If
-                Case HandleType.TapHandle
+                Case HandleType.Tap
                     If e.Button = MouseButtons.Left Then
                         HandleInfo.BoolClick = True
                         MouseStartLocation = e.Location

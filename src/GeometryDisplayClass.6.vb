@@ -59,7 +59,7 @@ Partial Public Class GeometryDisplayClass
 
         If HandleInfo.BoolClick = True Then
             Select Case HandleInfo.HandleType
-                Case HandleType.Angle
+                Case HandleType.Rotate
                     GeometryDisplayBox.Cursor = Cursors.Hand
                     ' Atan of dy/dx only covers -90 to 90 degrees, so 180 is added when dx is
                     ' negative and 360 when only dy is negative, giving 0 to 360. For example, dx
@@ -423,13 +423,13 @@ Partial Public Class GeometryDisplayClass
                         UpdateImage()
                     End If
 
-                Case HandleType.Split
+                Case HandleType.SplitRight
                     GeometryDisplayBox.Cursor = getSplitCursor(SelectedNode)
                     MoveSplit(SelectedNode, MouseCurrentLocationS, OriginalElement, OriginalNextElement)
 
-                ' SplitPrev moves the joint before the selected element, so the previous node is
+                ' SplitLeft moves the joint before the selected element, so the previous node is
                 ' passed with the previous and current originals.
-                Case HandleType.SplitPrev
+                Case HandleType.SplitLeft
                     GeometryDisplayBox.Cursor = getSplitCursor(SelectedNode)
                     MoveSplit(SelectedNode.PrevNode, MouseCurrentLocationS, OriginalPrevElement, OriginalElement)
 
@@ -444,7 +444,7 @@ Partial Public Class GeometryDisplayClass
             ToolStripStatusLabel1.Text = ""
             If HandleInfo.Bool Then
                 Select Case HandleInfo.HandleType
-                    Case HandleType.Angle
+                    Case HandleType.Rotate
                         GeometryDisplayBox.Cursor = Cursors.Hand
                         ToolStripStatusLabel1.Text = "Angle"
                     Case HandleType.Length
@@ -456,10 +456,10 @@ Partial Public Class GeometryDisplayClass
                     Case HandleType.EndArea
                         GeometryDisplayBox.Cursor = getAreaCursor(SelectedNode)
                         ToolStripStatusLabel1.Text = "End Area"
-                    Case HandleType.SplitPrev
+                    Case HandleType.SplitLeft
                         GeometryDisplayBox.Cursor = getSplitCursor(SelectedNode)
                         ToolStripStatusLabel1.Text = "Split"
-                    Case HandleType.Split
+                    Case HandleType.SplitRight
                         GeometryDisplayBox.Cursor = getSplitCursor(SelectedNode)
                         ToolStripStatusLabel1.Text = "Split"
                     Case HandleType.Driver

@@ -171,7 +171,7 @@ Partial Public Class GeometryDisplayClass
         End If
 
     End Sub
-    Private Sub DriverPositionBox_LostFocus()
+    Private Sub DriverPositionBox_LostFocus() Handles DriverPositionBox.LostFocus
 
         ' The total is computed in unit 1 and converted to the display length unit so the range
         ' check compares like units; a 2 m line shown in centimetres accepts 0 to 200.
@@ -197,7 +197,7 @@ Partial Public Class GeometryDisplayClass
     ''' Same rule as the driver position: accepted from 0 up to the total line length in the display
     ''' unit.
     ''' </summary>
-    Private Sub TapPositionBox_LostFocus()
+    Private Sub TapPositionBox_LostFocus() Handles TapPositionBox.LostFocus
 
         Dim Total As Double = TotalLength_Main()
         Total = ConvertLength(1, SettingsEdit.LengthUnit, Total)
@@ -418,7 +418,7 @@ Partial Public Class GeometryDisplayClass
 
 #Region "Form_Change"
 
-    Private Sub GeometryDisplayClass_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub GeometryDisplayClass_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
         ToolStripRearButton.Checked = SettingsEdit.ShowRear
         ToolStripFrontButton.Checked = SettingsEdit.ShowFront
@@ -443,7 +443,7 @@ Partial Public Class GeometryDisplayClass
         CollapseButton.Location = New Point(0 + SplitContainer1.SplitterDistance - CollapseButton.Width, 25 + CInt((GeometryDisplayBox.Height - CollapseButton.Height) / 2))
 
     End Sub
-    Private Sub GeometryDisplayClass_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub GeometryDisplayClass_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         ' Saves window size and splitter position so the load handler can restore them.
         SettingsEdit.GeometryWidth = Me.Width

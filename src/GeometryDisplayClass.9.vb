@@ -455,7 +455,7 @@ Partial Public Class GeometryDisplayClass
     End Sub
 
     ' Driver And Tap
-    Private Sub GeometryDisplayBox_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub GeometryDisplayBox_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles GeometryDisplayBox.MouseWheel
         Dim MouseScrollValueNoClickNeeded As Integer = CInt(e.Delta)
 
         ' One standard wheel notch has a Delta of 120, changing the scale by 0.6. Scrolling
@@ -902,16 +902,6 @@ Partial Public Class GeometryDisplayClass
             End If
 
         End If
-
-    End Sub
-
-
-    Private Sub DriverPositionBox_LostFocus() Handles DriverPositionBox.LostFocus
-
-    End Sub
-
-
-    Private Sub TapPositionBox_LostFocus() Handles TapPositionBox.LostFocus
 
     End Sub
 

@@ -107,4 +107,28 @@ Partial Public Class GeometryDisplayClass
     Public Event TLParameterUpdated As TLParameterUpdatedEventHandler
     Public Event SettingsUpdated As SettingsUpdatedEventHandler
 
+    ''' <summary>
+    ''' Sets the edit state that the parent's setters and the menus rely on: both roots, the
+    ''' handle size, the mouse buttons, the stuffing presets (kg/m³) and the element that Add
+    ''' Rear/Front Element starts from.
+    ''' </summary>
+    Public Sub New()
+        InitializeComponent()
+        TLGeometryEdit.RearEnclosure = New TreeNode With {.Tag = "Rear"}
+        TLGeometryEdit.FrontEnclosure = New TreeNode With {.Tag = "Front"}
+        HandleSize = 4
+        SelectMouseButton = MouseButtons.Left
+        OptionMouseButton = MouseButtons.Right
+        LightStuffing = 0.5
+        MediumStuffing = 1
+        HeavyStuffing = 2
+        With DefaultElement
+            .Length = 0.5
+            .StartArea = 0.02
+            .EndArea = 0.02
+            .Taper = 1
+            .HypExpT = 1
+        End With
+    End Sub
+
 End Class
