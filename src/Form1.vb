@@ -1,6 +1,7 @@
 ''' <summary>
 ''' The main window. It holds the driver, the settings and the design, keeps each design that the
-''' Enclosure window sends in an undo history, and opens the Enclosure window.
+''' Enclosure window sends in an undo history, opens the Enclosure window, and lists the
+''' frequency response of the design.
 ''' </summary>
 Public Class Form1
 
@@ -95,6 +96,7 @@ Public Class Form1
         History.RemoveRange(HistoryIndex + 1, History.Count - HistoryIndex - 1)
         History.Add(Tuple.Create(Design, e.DriverSetup))
         HistoryIndex = History.Count - 1
+        ReCalc(True)
     End Sub
 
     Private Sub Geometry_SettingsUpdated(ByVal Sender As Object, ByVal e As SettingsUpdatedEventArgs) Handles Geometry.SettingsUpdated
@@ -118,12 +120,21 @@ Public Class Form1
     Private Sub HandOnHistory()
         Geometry.DriverSetupFromParent = History(HistoryIndex).Item2
         Geometry.TLGeometryFromParent = History(HistoryIndex).Item1
+        ReCalc(True)
     End Sub
 
     ''' <summary>
-    ''' Recalculates the model of the current design.
+    ''' Lists the sound pressure level of the current design from 10 Hz to about 1 kHz, six rows
+    ''' an octave. A call on a change recalculates only while Auto Update is on.
     ''' </summary>
     Public Sub ReCalc(ByVal OnChange As Boolean)
+        If OnChange And Not Settings.AutoUpdate Then Exit Sub
+        ResponseList.Items.Clear()
+        For k As Integer = 0 To 40
+            Dim Frequency As Double = 10 * 2 ^ (k / 6)
+            Dim Level As Double = SoundPressureLevel(History(HistoryIndex).Item1, History(HistoryIndex).Item2, Driver, Settings.SpeedOfSound, Frequency)
+            ResponseList.Items.Add(String.Format("{0,8:0.0} Hz {1,7:0.0} dB", Frequency, Level))
+        Next
     End Sub
 
 End Class
