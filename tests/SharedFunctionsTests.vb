@@ -89,7 +89,7 @@ Public Class SharedFunctionsTests
 
     <Fact>
     Public Sub TreePathsAndPositionsFollowSiblingsAndParents()
-        Dim Design As TLParameters
+        Dim Design As New TLParameters
         Design.RearEnclosure = New TreeNode With {.Tag = "Rear"}
         Dim Across As TLElement = Element(0.5, 0.01, 0.01, 1)
         Dim Down As TLElement = Across
