@@ -220,6 +220,12 @@ Partial Public Class GeometryDisplayClass
         ' below, so the pan ends up in unscaled screen units.
         PanvalueElement.X = SettingsEdit.GeometryPanRight / ScaleDivide
         PanvalueElement.Y = SettingsEdit.GeometryPanUp / ScaleDivide
+        ' Front segments are drawn from the driver position, so they are tested there too.
+        If Split(GetTreeString(Node), ".")(0) = "Front" Then
+            PanvalueElement = DriverPosition(1)
+            PanvalueElement.X = PanvalueElement.X / ScaleDivide
+            PanvalueElement.Y = PanvalueElement.Y / ScaleDivide
+        End If
         Dim ElementPosition As PointF
         ElementPosition = NewGetPosition(Node, TLGeometryEdit)
         Dim CurElementLevel As TLElement = Node.Tag

@@ -18,6 +18,11 @@ Partial Public Class GeometryDisplayClass
             Dim Origin As PointF
             Origin.X = SettingsEdit.GeometryPanRight / ScaleDivide 'Convert from Scale to pixels
             Origin.Y = SettingsEdit.GeometryPanUp / ScaleDivide
+            If Split(GetTreeString(FirstElement), ".")(0) = "Front" Then 'Front elements start at the driver
+                Origin = DriverPosition(1)
+                Origin.X = Origin.X / ScaleDivide
+                Origin.Y = Origin.Y / ScaleDivide
+            End If
             Dim StartPoint As PointF = NewGetPosition(FirstElement, TLGeometryEdit)
             'NewGetPosition uses Scale (in)
             Dim SplitAngleNew As Double 'In degrees

@@ -264,6 +264,24 @@ Public Class EnclosureTests
     End Sub
 
     <Fact>
+    Public Sub FrontElementsAreSelectedAndSplitWhereTheyAreDrawnFromTheDriver()
+        Using Program As New RunningProgram
+            Program.Menu(MenuChoiceType.AddRearElement)
+            Program.Drag(Left, X0, Y0, X0 + 100, Y0)
+            Program.Menu(MenuChoiceType.AddFrontElement)
+            Program.Click(Left, 400, 350)
+            ' The front element runs 125 pixels from the driver, 100 pixels along the rear one.
+            Program.Drag(Left, X0 + 90, Y0 - 20, X0 + 240, Y0 + 20)
+            Assert.Equal("Element: Front.1", Program.Selection)
+
+            Program.Key(Keys.S)
+            Program.Drag(Left, X0 + 162, Y0 + 8, X0 + 175, Y0 + 8)
+            Assert.Equal(0.3, Program.Element("Front.1").Length, 9)
+            Assert.Equal(0.2, Program.Element("Front.2").Length, 9)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TappedHornToggleLinksTheTapAndDropsTheFrontView()
         Using Program As New RunningProgram
             Dim Window As GeometryDisplayClass = Program.Enclosure
