@@ -28,6 +28,7 @@ Partial Public Class GeometryDisplayClass
         Set(ByVal value As SettingsParameters)
             SettingsEdit = value
             AutoUpdateButton.Checked = SettingsEdit.AutoUpdate
+            UpdateUnits()
             UpdateModelForm()
         End Set
     End Property

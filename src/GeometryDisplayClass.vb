@@ -109,8 +109,8 @@ Partial Public Class GeometryDisplayClass
 
     ''' <summary>
     ''' Sets the edit state that the parent's setters and the menus rely on: both roots, the
-    ''' handle size, the mouse buttons, the stuffing presets (kg/m³) and the element that Add
-    ''' Rear/Front Element starts from.
+    ''' handle size, the mouse buttons, the stuffing presets (kg/m³), the shown sections and the
+    ''' element that Add Rear/Front Element starts from.
     ''' </summary>
     Public Sub New()
         InitializeComponent()
@@ -122,6 +122,9 @@ Partial Public Class GeometryDisplayClass
         LightStuffing = 0.5
         MediumStuffing = 1
         HeavyStuffing = 2
+        ShowElementInfo = True
+        ShowRearModelInfo = True
+        ShowFrontModelInfo = True
         With DefaultElement
             .Length = 0.5
             .StartArea = 0.02

@@ -339,6 +339,7 @@ Public Class EnclosureTests
     Public Sub EnclosureButtonReopensTheWindowOnTheDesignWhereItWasLeft()
         Using Program As New RunningProgram
             Program.Menu(MenuChoiceType.AddRearElement)
+            RunningProgram.Raise(Program.Enclosure.LengthUnitLabel, "OnClick", EventArgs.Empty)
             Program.Enclosure.Location = New Point(120, 90)
             Assert.Equal(New Point(120, 90), TransmissionLine.My.MySettings.Default.GeometryDisplayLocation)
             Program.Enclosure.Close()
@@ -347,6 +348,30 @@ Public Class EnclosureTests
             Dim Reopened As GeometryDisplayClass = CType(Program.Main.OwnedForms.Single(Function(f) Not f.IsDisposed), GeometryDisplayClass)
             Assert.Equal("0.5", Reopened.LengthLabel.Text)
             Assert.Equal(New Point(120, 90), Reopened.Location)
+            Assert.Equal("cm", Reopened.LengthUnitLabel.Text)
+            Assert.Equal("cm", Reopened.DriverPositionUnitLabel.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EnclosureWindowFirstOpensBesideTheMainWindow()
+        Using Program As New RunningProgram
+            Dim FirstPlace As String = CStr(TransmissionLine.My.MySettings.Default.Properties("GeometryDisplayLocation").DefaultValue)
+            Assert.True(CType(New PointConverter().ConvertFromInvariantString(FirstPlace), Point).X >= Program.Main.Width)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SectionTitlesCollapseAtTheFirstClickAndShowAtTheSecond()
+        Using Program As New RunningProgram
+            Dim Window As GeometryDisplayClass = Program.Enclosure
+            For Each Section In {(Window.ElementTitleLabel, Window.LengthBox), (Window.RearModelTitle, Window.WidthBox), (Window.FrontModelTitle, Window.VolumeLabel1)}
+                Dim Row As Integer = Window.TableLayoutPanel1.GetRow(Section.Item2)
+                RunningProgram.Raise(Section.Item1, "OnClick", EventArgs.Empty)
+                Assert.Equal(0.0F, Window.TableLayoutPanel1.RowStyles(Row).Height)
+                RunningProgram.Raise(Section.Item1, "OnClick", EventArgs.Empty)
+                Assert.Equal(22.0F, Window.TableLayoutPanel1.RowStyles(Row).Height)
+            Next
         End Using
     End Sub
 

@@ -39,7 +39,7 @@ Namespace My
         End Property
 
         <Global.System.Configuration.UserScopedSettingAttribute(), _
-         Global.System.Configuration.DefaultSettingValueAttribute("0, 0")> _
+         Global.System.Configuration.DefaultSettingValueAttribute("400, 0")> _
         Public Property GeometryDisplayLocation() As Global.System.Drawing.Point
             Get
                 Return CType(Me("GeometryDisplayLocation"), Global.System.Drawing.Point)
