@@ -80,6 +80,10 @@ Partial Public Class GeometryDisplayClass
 
         End If
 
+        TapPen.Dispose()
+        DriverPen.Dispose()
+        Dg.Dispose()
+
     End Sub
 
 #End Region
@@ -130,6 +134,9 @@ Partial Public Class GeometryDisplayClass
             Dg.DrawRectangle(SelectionBoxPen, UpperLeftAdjustment.X, UpperLeftAdjustment.Y, Width, Height)
 
         End If
+
+        SelectionBoxPen.Dispose()
+        Dg.Dispose()
 
     End Sub
 
@@ -348,11 +355,11 @@ Partial Public Class GeometryDisplayClass
         EndPen = ElementShape
 
         ' The last element of a branch gets a solid end wall when closed and no visible end when
-        ' open. A dark orange end marks a join with a sibling that ElementMergeBoolSibling
-        ' accepts.
+        ' open, drawn with a transparent pen because a pen of width 0 still draws one pixel. A
+        ' dark orange end marks a join with a sibling that ElementMergeBoolSibling accepts.
         If Node.Index = Node.Parent.Nodes.Count - 1 Then
             If CType(Node.Tag, TLElement).OpenEnd Then
-                EndPen.Width = 0
+                EndPen = Pens.Transparent
             Else
                 EndPen = ElementPen
             End If
@@ -417,6 +424,12 @@ Partial Public Class GeometryDisplayClass
 
         End If
 
+        DampingBrush.Dispose()
+        SelectionBoxPen.Dispose()
+        ElementPen.Dispose()
+        ElementShape.Dispose()
+        Dg.Dispose()
+
         ' Children are drawn after their parent, so they paint over it.
         For Each ChildNode As TreeNode In Node.Nodes
             DrawElementRecursive(ChildNode, Tree)
@@ -430,10 +443,12 @@ Partial Public Class GeometryDisplayClass
 
         CheckDriverPosition()
 
-        ' A new bitmap is made on every redraw. It is skipped at zero size because Bitmap cannot
-        ' be created with zero width or height.
+        ' A new bitmap is made on every redraw and the one it replaces is released. It is skipped
+        ' at zero size because Bitmap cannot be created with zero width or height.
         If Not IsNothing(TLGeometryEdit.RearEnclosure) And GeometryDisplayBox.Width > 0 And GeometryDisplayBox.Height > 0 Then
+            Dim OldImage As Image = GeometryDisplayBox.Image
             GeometryDisplayBox.Image = New Bitmap(GeometryDisplayBox.Width, GeometryDisplayBox.Height)
+            If Not IsNothing(OldImage) Then OldImage.Dispose()
             DrawElement()
         End If
 

@@ -17,7 +17,7 @@ Partial Public Class GeometryDisplayClass
 
         CheckHandleLocation(e.Location)
 
-        If HandleInfo.Bool Then
+        If HandleInfo.Bool And e.Button = MouseButtons.Left Then
             Select Case HandleInfo.HandleType
                 Case HandleType.Rotate
                     If e.Button = MouseButtons.Left Then

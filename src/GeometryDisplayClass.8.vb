@@ -162,11 +162,12 @@ Partial Public Class GeometryDisplayClass
     Private Sub WidthBox_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WidthBox.LostFocus
 
         ' Width is typed in the enclosure depth unit and stored in unit 1. Text outside 0.00001 to
-        ' 1000 is not stored.
-        If ErrorCheckNum(WidthBox.Text, 0.00001, 1000) = True Then
+        ' 1000 is not stored, and only a change is sent.
+        If ErrorCheckNum(WidthBox.Text, 0.00001, 1000) AndAlso TLGeometryEdit.Width <> ConvertLength(SettingsEdit.EnclosureDepthUnit, 1, WidthBox.Text) Then
 
             TLGeometryEdit.Width = ConvertLength(SettingsEdit.EnclosureDepthUnit, 1, WidthBox.Text)
             UpdateImage()
+            SendValues()
 
         End If
 
@@ -217,7 +218,7 @@ Partial Public Class GeometryDisplayClass
     End Sub
     Private Sub StartAreaBox_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StartAreaBox.LostFocus
 
-        If Not IsNothing(SelectedNode) And SupressFormChangeDetection = False Then
+        If Not IsNothing(SelectedNode) And SupressFormChangeDetection = False And IsNumeric(StartAreaBox.Text) And IsNumeric(EndAreaBox.Text) And IsNumeric(TaperRatioBox.Text) Then
 
             Dim Element As TLElement = SelectedNode.Tag
 
@@ -247,7 +248,7 @@ Partial Public Class GeometryDisplayClass
     End Sub
     Private Sub EndAreaBox_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EndAreaBox.LostFocus
 
-        If Not IsNothing(SelectedNode) And SupressFormChangeDetection = False Then
+        If Not IsNothing(SelectedNode) And SupressFormChangeDetection = False And IsNumeric(StartAreaBox.Text) And IsNumeric(EndAreaBox.Text) And IsNumeric(TaperRatioBox.Text) Then
 
             Dim Element As TLElement = SelectedNode.Tag
 
@@ -270,7 +271,7 @@ Partial Public Class GeometryDisplayClass
     End Sub
     Private Sub TaperRatioBox_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TaperRatioBox.LostFocus
 
-        If Not IsNothing(SelectedNode) And SupressFormChangeDetection = False Then
+        If Not IsNothing(SelectedNode) And SupressFormChangeDetection = False And IsNumeric(StartAreaBox.Text) And IsNumeric(EndAreaBox.Text) And IsNumeric(TaperRatioBox.Text) Then
 
             ' The ratio itself is not kept on the element; only the start and end areas it
             ' produces are stored.
@@ -295,7 +296,7 @@ Partial Public Class GeometryDisplayClass
 
             Dim Element As TLElement = SelectedNode.Tag
 
-            If ConvertLength(SettingsEdit.LengthUnit, 1, LengthBox.Text) <> Element.Length And Not IsNothing(SelectedNode) Then
+            If IsNumeric(LengthBox.Text) AndAlso ConvertLength(SettingsEdit.LengthUnit, 1, LengthBox.Text) <> Element.Length And Not IsNothing(SelectedNode) Then
 
                 Element.Length = ConvertLength(SettingsEdit.LengthUnit, 1, LengthBox.Text)
                 SelectedNode.Tag = Element
@@ -316,7 +317,7 @@ Partial Public Class GeometryDisplayClass
             Dim Element As TLElement = SelectedNode.Tag
 
             ' The angle is taken as typed, with no unit conversion.
-            If CDbl(AngleBox.Text) <> Element.Angle And Not IsNothing(SelectedNode) Then
+            If IsNumeric(AngleBox.Text) AndAlso CDbl(AngleBox.Text) <> Element.Angle And Not IsNothing(SelectedNode) Then
 
                 Element.Angle = CDbl(AngleBox.Text)
                 SelectedNode.Tag = Element
@@ -350,16 +351,16 @@ Partial Public Class GeometryDisplayClass
 
             Dim Element As TLElement = SelectedNode.Tag
 
-            If LengthBox.Focused = True Then Element.Length = ConvertLength(SettingsEdit.LengthUnit, 1, LengthBox.Text)
-            If AngleBox.Focused = True Then Element.Angle = CDbl(AngleBox.Text)
-            If StartAreaBox.Focused = True Or EndAreaBox.Focused = True Or TaperRatioBox.Focused = True Then
+            If LengthBox.Focused = True And IsNumeric(LengthBox.Text) Then Element.Length = ConvertLength(SettingsEdit.LengthUnit, 1, LengthBox.Text)
+            If AngleBox.Focused = True And IsNumeric(AngleBox.Text) Then Element.Angle = CDbl(AngleBox.Text)
+            If (StartAreaBox.Focused = True Or EndAreaBox.Focused = True Or TaperRatioBox.Focused = True) And IsNumeric(StartAreaBox.Text) And IsNumeric(EndAreaBox.Text) And IsNumeric(TaperRatioBox.Text) Then
 
                 UpdateTaperRatio()
                 Element.StartArea = ConvertArea(SettingsEdit.StartAreaUnit, 1, StartAreaBox.Text)
                 Element.EndArea = ConvertArea(SettingsEdit.EndAreaUnit, 1, EndAreaBox.Text)
 
             End If
-            If StuffingBox.Focused = True Then Element.StuffingDensity = ConvertDensity(SettingsEdit.DensityUnit, 1, StuffingBox.Text)
+            If StuffingBox.Focused = True And IsNumeric(StuffingBox.Text) Then Element.StuffingDensity = ConvertDensity(SettingsEdit.DensityUnit, 1, StuffingBox.Text)
 
             SelectedNode.Tag = Element
 
@@ -399,7 +400,7 @@ Partial Public Class GeometryDisplayClass
 
             Dim Element As TLElement = SelectedNode.Tag
 
-            If CDbl(StuffingBox.Text) <> Element.StuffingDensity Then
+            If IsNumeric(StuffingBox.Text) AndAlso ConvertDensity(SettingsEdit.DensityUnit, 1, StuffingBox.Text) <> Element.StuffingDensity Then
 
                 Element.StuffingDensity = ConvertDensity(SettingsEdit.DensityUnit, 1, StuffingBox.Text)
                 SelectedNode.Tag = Element

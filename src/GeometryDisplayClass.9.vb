@@ -96,8 +96,11 @@ Partial Public Class GeometryDisplayClass
         If e.KeyCode = Keys.Enter Then
 
             ' Width is typed in EnclosureDepthUnit, not LengthUnit, and stored in unit 1.
-            TLGeometryEdit.Width = ConvertLength(SettingsEdit.EnclosureDepthUnit, 1, CType(WidthBox.Text, Double))
-            UpdateImage()
+            If ErrorCheckNum(WidthBox.Text, 0.00001, 1000) Then
+                TLGeometryEdit.Width = ConvertLength(SettingsEdit.EnclosureDepthUnit, 1, CType(WidthBox.Text, Double))
+                UpdateImage()
+                SendValues()
+            End If
             e.Handled = True
         End If
     End Sub
@@ -130,8 +133,12 @@ Partial Public Class GeometryDisplayClass
 
     Private Sub TapPositionKeyDownEvent(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TapPositionBox.KeyDown
         If e.KeyCode = Keys.Enter Then
-            DriverSetupEdit.TapPosition = ConvertLength(SettingsEdit.LengthUnit, 1, CType(TapPositionBox.Text, Double))
-            UpdateImage()
+            ' Same range as the driver position: 0 to the total length in the display unit.
+            If ErrorCheckNum(TapPositionBox.Text, 0, ConvertLength(1, SettingsEdit.LengthUnit, TotalLength_Main())) Then
+                DriverSetupEdit.TapPosition = ConvertLength(SettingsEdit.LengthUnit, 1, CType(TapPositionBox.Text, Double))
+                UpdateImage()
+                SendValues()
+            End If
             e.Handled = True
         End If
     End Sub
@@ -887,7 +894,7 @@ Partial Public Class GeometryDisplayClass
             Element = CType(SelectedNode.Tag, TLElement)
 
             ' See if user wanted change
-            If CType(HypExpTBox.Text, Double) <> Element.HypExpT And Not IsNothing(SelectedNode) Then
+            If IsNumeric(HypExpTBox.Text) AndAlso CType(HypExpTBox.Text, Double) <> Element.HypExpT And Not IsNothing(SelectedNode) Then
 
                 ' If so process change
                 Element.HypExpT = CType(HypExpTBox.Text, Double)

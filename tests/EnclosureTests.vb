@@ -159,15 +159,33 @@ Public Class EnclosureTests
             Program.Enter(Window.HypExpTBox, "2")
             Assert.Equal(4, Program.Element("Rear.1").Taper)
             Assert.Equal(2, Program.Element("Rear.1").HypExpT)
+            ' Text that is no number is left unstored, whether the box is left or Enter is pressed.
+            For Each Box As Control In {Window.LengthBox, Window.AngleBox, Window.StuffingBox, Window.EndAreaBox, Window.HypExpTBox}
+                Program.Enter(Box, "abc")
+                Box.Focus()
+                Program.Press(Box, "abc")
+            Next
+            Element = Program.Element("Rear.1")
+            Assert.Equal({0.6, 45, 1.5, 0.04, 0.02, 2}, {Element.Length, Element.Angle, Element.StuffingDensity, Element.StartArea, Element.EndArea, Element.HypExpT})
 
             Program.Enter(Window.WidthBox, "0")
             Program.Enter(Window.DriverPositionBox, "0.7")
             Assert.Equal(0, Program.Setup.DriverPosition)
             Assert.Equal(0.2, Program.Design.Width)
             Program.Enter(Window.WidthBox, "0.3")
+            Assert.Equal(0.3, Program.Design.Width)
             Program.Enter(Window.DriverPositionBox, "0.6")
             Assert.Equal(0.6, Program.Setup.DriverPosition)
             Assert.Equal(0.3, Program.Design.Width)
+
+            ' Enter stores and sends what lies inside the range.
+            Window.THButton.PerformClick()
+            Program.Press(Window.TapPositionBox, "0.4")
+            Program.Press(Window.TapPositionBox, "0.7")
+            Program.Press(Window.WidthBox, "")
+            Program.Press(Window.WidthBox, "0.25")
+            Assert.Equal(0.4, Program.Setup.TapPosition)
+            Assert.Equal(0.25, Program.Design.Width)
         End Using
     End Sub
 
@@ -194,7 +212,10 @@ Public Class EnclosureTests
             RunningProgram.Raise(Window.EnclosureVolumeLabel, "OnClick", EventArgs.Empty)
             Assert.Equal("l", Window.EnclosureVolumeLabel.Text)
             Assert.Equal("12", Window.VolumeLabel.Text)
+            Program.Enter(Window.StuffingBox, "1")
             RunningProgram.Raise(Window.DensityUnitLabel, "OnClick", EventArgs.Empty)
+            Program.Enter(Window.StuffingBox, "1")
+            Assert.Equal(ConvertDensity(2, 1, 1), Program.Element("Rear.1").StuffingDensity, 9)
             RunningProgram.Raise(Window.DensityUnitLabel, "OnClick", EventArgs.Empty)
             Assert.Equal("kg/m³", Window.DensityUnitLabel.Text)
         End Using
@@ -308,6 +329,11 @@ Public Class EnclosureTests
             Program.Menu(MenuChoiceType.ResetView)
             Assert.Equal({100, 170}, {Program.Settings.GeometryPanRight, Program.Settings.GeometryPanUp})
             Assert.Equal(4, Program.Settings.GeometryScale)
+
+            ' Each redraw releases the picture it replaces.
+            Dim Shown As Image = Program.Enclosure.GeometryDisplayBox.Image
+            Program.Menu(MenuChoiceType.ResetView)
+            Assert.Throws(Of ArgumentException)(Function() Shown.Width)
         End Using
     End Sub
 

@@ -70,6 +70,14 @@ Friend Class RunningProgram
     End Sub
 
     ''' <summary>
+    ''' Types into a box and presses Enter.
+    ''' </summary>
+    Public Sub Press(ByVal Box As Control, ByVal Text As String)
+        Box.Text = Text
+        Raise(Box, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+    End Sub
+
+    ''' <summary>
     ''' The node at a path such as "Rear.2.1" in the last design sent.
     ''' </summary>
     Public Function Node(ByVal Path As String) As TreeNode
