@@ -129,6 +129,13 @@ Partial Public Class GeometryDisplayClass
     End Sub
 
     ''' <summary>
+    ''' UpdateTaperRatio and the area handlers read all three boxes, so each must hold a number.
+    ''' </summary>
+    Private Function AreaBoxesAreNumeric() As Boolean
+        Return IsNumeric(StartAreaBox.Text) And IsNumeric(EndAreaBox.Text) And IsNumeric(TaperRatioBox.Text)
+    End Function
+
+    ''' <summary>
     ''' Exactly one of start area, end area and taper ratio is checked, and that one is recomputed
     ''' from the other two. Areas are converted to unit 1 before dividing so differing display units
     ''' cancel out; a start of 100 and an end of 200 in the same unit give a ratio of 2.
@@ -218,7 +225,7 @@ Partial Public Class GeometryDisplayClass
     End Sub
     Private Sub StartAreaBox_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StartAreaBox.LostFocus
 
-        If Not IsNothing(SelectedNode) And SupressFormChangeDetection = False And IsNumeric(StartAreaBox.Text) And IsNumeric(EndAreaBox.Text) And IsNumeric(TaperRatioBox.Text) Then
+        If Not IsNothing(SelectedNode) And SupressFormChangeDetection = False And AreaBoxesAreNumeric() Then
 
             Dim Element As TLElement = SelectedNode.Tag
 
@@ -248,7 +255,7 @@ Partial Public Class GeometryDisplayClass
     End Sub
     Private Sub EndAreaBox_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EndAreaBox.LostFocus
 
-        If Not IsNothing(SelectedNode) And SupressFormChangeDetection = False And IsNumeric(StartAreaBox.Text) And IsNumeric(EndAreaBox.Text) And IsNumeric(TaperRatioBox.Text) Then
+        If Not IsNothing(SelectedNode) And SupressFormChangeDetection = False And AreaBoxesAreNumeric() Then
 
             Dim Element As TLElement = SelectedNode.Tag
 
@@ -271,7 +278,7 @@ Partial Public Class GeometryDisplayClass
     End Sub
     Private Sub TaperRatioBox_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TaperRatioBox.LostFocus
 
-        If Not IsNothing(SelectedNode) And SupressFormChangeDetection = False And IsNumeric(StartAreaBox.Text) And IsNumeric(EndAreaBox.Text) And IsNumeric(TaperRatioBox.Text) Then
+        If Not IsNothing(SelectedNode) And SupressFormChangeDetection = False And AreaBoxesAreNumeric() Then
 
             ' The ratio itself is not kept on the element; only the start and end areas it
             ' produces are stored.
@@ -353,7 +360,7 @@ Partial Public Class GeometryDisplayClass
 
             If LengthBox.Focused = True And IsNumeric(LengthBox.Text) Then Element.Length = ConvertLength(SettingsEdit.LengthUnit, 1, LengthBox.Text)
             If AngleBox.Focused = True And IsNumeric(AngleBox.Text) Then Element.Angle = CDbl(AngleBox.Text)
-            If (StartAreaBox.Focused = True Or EndAreaBox.Focused = True Or TaperRatioBox.Focused = True) And IsNumeric(StartAreaBox.Text) And IsNumeric(EndAreaBox.Text) And IsNumeric(TaperRatioBox.Text) Then
+            If (StartAreaBox.Focused = True Or EndAreaBox.Focused = True Or TaperRatioBox.Focused = True) And AreaBoxesAreNumeric() Then
 
                 UpdateTaperRatio()
                 Element.StartArea = ConvertArea(SettingsEdit.StartAreaUnit, 1, StartAreaBox.Text)

@@ -95,12 +95,8 @@ Partial Public Class GeometryDisplayClass
     Private Sub WidthKeyDownEvent(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles WidthBox.KeyDown
         If e.KeyCode = Keys.Enter Then
 
-            ' Width is typed in EnclosureDepthUnit, not LengthUnit, and stored in unit 1.
-            If ErrorCheckNum(WidthBox.Text, 0.00001, 1000) Then
-                TLGeometryEdit.Width = ConvertLength(SettingsEdit.EnclosureDepthUnit, 1, CType(WidthBox.Text, Double))
-                UpdateImage()
-                SendValues()
-            End If
+            ' Enter stores and sends the width as leaving the box does.
+            WidthBox_LostFocus(sender, e)
             e.Handled = True
         End If
     End Sub
@@ -133,12 +129,8 @@ Partial Public Class GeometryDisplayClass
 
     Private Sub TapPositionKeyDownEvent(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TapPositionBox.KeyDown
         If e.KeyCode = Keys.Enter Then
-            ' Same range as the driver position: 0 to the total length in the display unit.
-            If ErrorCheckNum(TapPositionBox.Text, 0, ConvertLength(1, SettingsEdit.LengthUnit, TotalLength_Main())) Then
-                DriverSetupEdit.TapPosition = ConvertLength(SettingsEdit.LengthUnit, 1, CType(TapPositionBox.Text, Double))
-                UpdateImage()
-                SendValues()
-            End If
+            ' Enter stores and sends the tap position as leaving the box does.
+            TapPositionBox_LostFocus()
             e.Handled = True
         End If
     End Sub
