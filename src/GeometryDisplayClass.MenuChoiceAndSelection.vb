@@ -4,37 +4,31 @@ Partial Public Class GeometryDisplayClass
     'Form variables to be declared here
 
     Private Sub menuChoice(sender As Object, e As EventArgs)
-        ' The menu item's Tag carries the action code that the If chain below dispatches on; codes
-        ' 4 to 6 set the taper, 11 to 15 set the stuffing, 17, 18, 21 and 22 copy and paste.
-        Dim R As Integer = DirectCast(sender, ToolStripMenuItem).Tag
+        ' The menu item's Tag carries the action that the If chain below dispatches on.
+        Dim Choice As MenuChoiceType = DirectCast(sender, ToolStripMenuItem).Tag
         Dim ElementData As TLElement
-        Dim ElementDensityData As TLElement
-        Dim ElementDensityDataLight As TLElement
-        Dim ElementDensityDataMedium As TLElement
-        Dim ElementDensityDataHeavy As TLElement
         Dim ElementDensityChangeString As String
         Dim NewElementLevel As TLElement
         Dim NewNode As TreeNode
         Dim NewChildNode As TreeNode
-        Dim R_Density As Double
+        Dim DisplayDensity As Double
         Dim LoopElement As TLElement
-        If R = 1 Then NewRearElement()
-        If R = 19 Then NewFrontElement()
-        If R = 2 Then DeleteElement()
-        If R = 3 Then NewBranch()
-        If R > 3 And R < 7 Then
+        If Choice = MenuChoiceType.AddRearElement Then NewRearElement()
+        If Choice = MenuChoiceType.AddFrontElement Then NewFrontElement()
+        If Choice = MenuChoiceType.DeleteElement Then DeleteElement()
+        If Choice = MenuChoiceType.AddBranch Then NewBranch()
+        If Choice >= MenuChoiceType.ParabolicTaper And Choice <= MenuChoiceType.ConicalTaper Then
             If Not IsNothing(SelectedNode) Then
                 ElementData = SelectedNode.Tag
-                ' Codes 4, 5 and 6 map to taper types 1, 2 and 3. For example, code 5 gives Taper
-                ' = 5 - 3 = 2.
-                ElementData.Taper = R - 3
+                ' Parabolic, exponential and conical map to taper types 1, 2 and 3.
+                ElementData.Taper = Choice - MenuChoiceType.ParabolicTaper + 1
                 SelectedNode.Tag = ElementData
                 UpdateImage()
                 SendValues()
             End If
         End If
-        If R = 7 Then SplitElement()
-        If R = 8 Then
+        If Choice = MenuChoiceType.SplitElement Then SplitElement()
+        If Choice = MenuChoiceType.JoinElement Then
             If Not IsNothing(SelectedNode) Then
                 If Not IsNothing(SelectedNode.NextNode) Then
                     ' Merging with the next sibling is allowed only if that sibling has no
@@ -60,61 +54,61 @@ Partial Public Class GeometryDisplayClass
             UpdateImage()
             SendValues()
         End If
-        If R = 9 Then OpenBoundaryElement()
-        If R = 10 Then ClosedBoundaryElement()
-        If R = 11 Then
-            ElementDensityData = SelectedNode.Tag
-            ElementDensityData.StuffingDensity = 0
-            SelectedNode.Tag = ElementDensityData
+        If Choice = MenuChoiceType.OpenBoundary Then OpenBoundaryElement()
+        If Choice = MenuChoiceType.ClosedBoundary Then ClosedBoundaryElement()
+        If Choice = MenuChoiceType.NoneStuffing Then
+            ElementData = SelectedNode.Tag
+            ElementData.StuffingDensity = 0
+            SelectedNode.Tag = ElementData
             UpdateImage()
             SendValues()
             UpdateElementForm()
         End If
-        If R = 12 Then
-            ElementDensityDataLight = SelectedNode.Tag
-            ElementDensityDataLight.StuffingDensity = LightStuffing
-            SelectedNode.Tag = ElementDensityDataLight
+        If Choice = MenuChoiceType.LightStuffing Then
+            ElementData = SelectedNode.Tag
+            ElementData.StuffingDensity = LightStuffing
+            SelectedNode.Tag = ElementData
             UpdateImage()
             SendValues()
             UpdateElementForm()
         End If
-        If R = 13 Then
-            ElementDensityDataMedium = SelectedNode.Tag
-            ElementDensityDataMedium.StuffingDensity = MediumStuffing
-            SelectedNode.Tag = ElementDensityDataMedium
+        If Choice = MenuChoiceType.MediumStuffing Then
+            ElementData = SelectedNode.Tag
+            ElementData.StuffingDensity = MediumStuffing
+            SelectedNode.Tag = ElementData
             UpdateImage()
             SendValues()
             UpdateElementForm()
         End If
-        If R = 14 Then
-            ElementDensityDataHeavy = SelectedNode.Tag
-            ElementDensityDataHeavy.StuffingDensity = HeavyStuffing
-            SelectedNode.Tag = ElementDensityDataHeavy
+        If Choice = MenuChoiceType.HeavyStuffing Then
+            ElementData = SelectedNode.Tag
+            ElementData.StuffingDensity = HeavyStuffing
+            SelectedNode.Tag = ElementData
             UpdateImage()
             SendValues()
             UpdateElementForm()
         End If
-        If R = 15 Then
-            NewElementLevel = SelectedNode.Tag
+        If Choice = MenuChoiceType.CustomStuffing Then
+            ElementData = SelectedNode.Tag
             ElementDensityChangeString = ""
             ' The prompt repeats until the text passes ErrorCheckNum with the range 0 to 100.
             While Not ErrorCheckNum(ElementDensityChangeString, 0, 100)
                 ' The stored density is in unit 1 and is converted to the user's display unit only
                 ' to fill the default answer.
-                R_Density = ConvertDensity(1, SettingsEdit.DensityUnit, NewElementLevel.StuffingDensity)
-                ElementDensityChangeString = InputBox("Define stuffing density " & UnitStringDensity(SettingsEdit.DensityUnit), "Stuffing Density", R_Density.ToString)
+                DisplayDensity = ConvertDensity(1, SettingsEdit.DensityUnit, ElementData.StuffingDensity)
+                ElementDensityChangeString = InputBox("Define stuffing density " & UnitStringDensity(SettingsEdit.DensityUnit), "Stuffing Density", DisplayDensity.ToString)
                 ' An empty answer, which is what InputBox returns on Cancel, leaves the element
                 ' unchanged.
                 If ElementDensityChangeString = "" Then Exit Sub
             End While
             ' The answer is converted back to unit 1 before it is stored.
-            NewElementLevel.StuffingDensity = ConvertDensity(SettingsEdit.DensityUnit, 1, ElementDensityChangeString)
-            SelectedNode.Tag = NewElementLevel
+            ElementData.StuffingDensity = ConvertDensity(SettingsEdit.DensityUnit, 1, ElementDensityChangeString)
+            SelectedNode.Tag = ElementData
             UpdateImage()
             SendValues()
             UpdateElementForm()
         End If
-        If R = 16 Then
+        If Choice = MenuChoiceType.InsertElement Then
             ' The new node is inserted right after the selected node at the same level, so its
             ' PrevNode is the selected node.
             NewNode = SelectedNode.Parent.Nodes.Insert(SelectedNode.Index + 1, "New Node")
@@ -123,13 +117,9 @@ Partial Public Class GeometryDisplayClass
             ' The new segment starts and ends at the previous segment's end area, so it has a
             ' constant cross-section that joins smoothly.
             NewElementLevel.EndArea = NewElementLevel.StartArea
-            LoopElement = NewNode.PrevNode.Tag
             NewElementLevel.Length = LoopElement.Length
-            LoopElement = NewNode.PrevNode.Tag
             NewElementLevel.OpenEnd = LoopElement.OpenEnd
-            LoopElement = NewNode.PrevNode.Tag
             NewElementLevel.Taper = LoopElement.Taper
-            LoopElement = NewNode.PrevNode.Tag
             NewElementLevel.StuffingDensity = LoopElement.StuffingDensity
             ' New segments alternate direction by depth. Even levels point at 90 degrees and odd
             ' levels at 0, so level 0 gives 90.
@@ -144,10 +134,10 @@ Partial Public Class GeometryDisplayClass
             UpdateImage()
             SendValues()
         End If
-        If R = 17 Then CopyNodeSub()
-        If R = 18 Then PasteAfter()
-        If R = 21 Then PasteBefore()
-        If R = 22 Then
+        If Choice = MenuChoiceType.CopyElement Then CopyNodeSub()
+        If Choice = MenuChoiceType.PasteElement Then PasteAfter()
+        If Choice = MenuChoiceType.PasteElementBefore Then PasteBefore()
+        If Choice = MenuChoiceType.PasteElementAsBranch Then
             ' A pasted child is added only under a node that has no children yet.
             If Not IsNothing(SelectedNode) AndAlso Not IsNothing(CopyNode) AndAlso SelectedNode.Nodes.Count = 0 Then
                 NewChildNode = SelectedNode.Nodes.Add("-")
@@ -157,8 +147,8 @@ Partial Public Class GeometryDisplayClass
                 SendValues()
             End If
         End If
-        If R = 20 Then ReverseElement()
-        If R = 24 Then ResetView()
+        If Choice = MenuChoiceType.ReverseElement Then ReverseElement()
+        If Choice = MenuChoiceType.ResetView Then ResetView()
     End Sub
 
     Private Sub RectangleSelectNode()
