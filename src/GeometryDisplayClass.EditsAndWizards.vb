@@ -31,13 +31,13 @@ Partial Public Class GeometryDisplayClass
 
     Structure HandleStruct
 
-        Dim Bool As Boolean
-        Dim BoolClick As Boolean
+        Dim OnHandle As Boolean
+        Dim Dragging As Boolean
         Dim HandleType As HandleType
 
-        Sub New(ByVal myBool As Boolean, ByVal myBoolClick As Boolean, ByVal myHandleType As HandleType)
-            Bool = myBool
-            BoolClick = myBoolClick
+        Sub New(ByVal myOnHandle As Boolean, ByVal myDragging As Boolean, ByVal myHandleType As HandleType)
+            OnHandle = myOnHandle
+            Dragging = myDragging
             HandleType = myHandleType
         End Sub
 

@@ -195,20 +195,20 @@ Partial Public Class GeometryDisplayClass
             'check if it is on the handle
             If Mouse.X > LengthCoord.X - HandleSize And Mouse.X < LengthCoord.X + HandleSize _
             And Mouse.Y > LengthCoord.Y - HandleSize And Mouse.Y < LengthCoord.Y + HandleSize Then
-                HandleInfo.Bool = True
+                HandleInfo.OnHandle = True
                 HandleInfo.HandleType = HandleType.[Length]
             ElseIf _
                 Mouse.X > BodyRotateCoord.X - HandleSize And Mouse.X < BodyRotateCoord.X + HandleSize _
                 And Mouse.Y > BodyRotateCoord.Y - HandleSize And Mouse.Y < BodyRotateCoord.Y + HandleSize Then
-                HandleInfo.Bool = True
+                HandleInfo.OnHandle = True
                 HandleInfo.HandleType = HandleType.Rotate
             ElseIf Mouse.X > StartAreaCoord.X - HandleSize And Mouse.X < StartAreaCoord.X + HandleSize _
                 And Mouse.Y > StartAreaCoord.Y - HandleSize And Mouse.Y < StartAreaCoord.Y + HandleSize Then
-                HandleInfo.Bool = True
+                HandleInfo.OnHandle = True
                 HandleInfo.HandleType = HandleType.StartArea
             ElseIf Mouse.X > EndAreaCoord.X - HandleSize And Mouse.X < EndAreaCoord.X + HandleSize _
                 And Mouse.Y > EndAreaCoord.Y - HandleSize And Mouse.Y < EndAreaCoord.Y + HandleSize Then
-                HandleInfo.Bool = True
+                HandleInfo.OnHandle = True
                 HandleInfo.HandleType = HandleType.EndArea
             ElseIf PointInPolygonNew2D(HandleCoords, Mouse) Then
                 ' A right split handle needs a next element that ElementMergeBoolSibling accepts.
@@ -216,7 +216,7 @@ Partial Public Class GeometryDisplayClass
                 ' point either.
                 If Not IsNothing(SelectedNode.NextNode) Then
                     If ElementMergeBoolSibling(CType(SelectedNode.Tag, TLElement), CType(SelectedNode.NextNode.Tag, TLElement)) Then
-                        HandleInfo.Bool = True
+                        HandleInfo.OnHandle = True
                         HandleInfo.HandleType = HandleType.SplitRight
                     End If
                 End If
@@ -225,7 +225,7 @@ Partial Public Class GeometryDisplayClass
                 If Not IsNothing(SelectedNode.PrevNode) Then
 
                     If ElementMergeBoolSibling(CType(SelectedNode.PrevNode.Tag, TLElement), CType(SelectedNode.Tag, TLElement)) Then
-                        HandleInfo.Bool = True
+                        HandleInfo.OnHandle = True
                         HandleInfo.HandleType = HandleType.SplitLeft
                     End If
                 End If
@@ -239,7 +239,7 @@ Partial Public Class GeometryDisplayClass
         ' applied.
         If Mouse.X > DriverXY.X - HandleSize And Mouse.X < DriverXY.X + HandleSize _
                     And Mouse.Y > DriverXY.Y - HandleSize And Mouse.Y < DriverXY.Y + HandleSize Then
-            HandleInfo.Bool = True
+            HandleInfo.OnHandle = True
             HandleInfo.HandleType = HandleType.Driver
         End If
         ' Only tap position 2 is tested.
@@ -248,7 +248,7 @@ Partial Public Class GeometryDisplayClass
             DriverXY = DriverPosition(2)
             If Mouse.X > DriverXY.X - HandleSize And Mouse.X < DriverXY.X + HandleSize _
                         And Mouse.Y > DriverXY.Y - HandleSize And Mouse.Y < DriverXY.Y + HandleSize Then
-                HandleInfo.Bool = True
+                HandleInfo.OnHandle = True
                 HandleInfo.HandleType = HandleType.Tap
             End If
         End If

@@ -13,15 +13,15 @@ Partial Public Class GeometryDisplayClass
         MouseHasMoved = False
 
         ' Cleared before the check, so only a handle found at this point counts.
-        HandleInfo.Bool = False
+        HandleInfo.OnHandle = False
 
         CheckHandleLocation(e.Location)
 
-        If HandleInfo.Bool And e.Button = MouseButtons.Left Then
+        If HandleInfo.OnHandle And e.Button = MouseButtons.Left Then
             Select Case HandleInfo.HandleType
                 Case HandleType.Rotate
                     If e.Button = MouseButtons.Left Then
-                        HandleInfo.BoolClick = True
+                        HandleInfo.Dragging = True
                         ' Records the element under the handle when the drag begins.
                         OriginalElement = CType(SelectedNode.Tag, TLElement)
                         MouseStartLocation = e.Location
@@ -29,7 +29,7 @@ Partial Public Class GeometryDisplayClass
                     End If
                 Case HandleType.Length
                     If e.Button = MouseButtons.Left Then
-                        HandleInfo.BoolClick = True
+                        HandleInfo.Dragging = True
                         OriginalElement = CType(SelectedNode.Tag, TLElement)
                         MouseStartLocation = e.Location
 
@@ -37,7 +37,7 @@ Partial Public Class GeometryDisplayClass
                     End If
                 Case HandleType.StartArea
                     If e.Button = MouseButtons.Left Then
-                        HandleInfo.BoolClick = True
+                        HandleInfo.Dragging = True
                         OriginalElement = CType(SelectedNode.Tag, TLElement)
                         ' The first element of a list has no previous node, so it is read only
                         ' when one exists.
@@ -62,7 +62,7 @@ Partial Public Class GeometryDisplayClass
                     End If
                 Case HandleType.EndArea
                     If e.Button = MouseButtons.Left Then
-                        HandleInfo.BoolClick = True
+                        HandleInfo.Dragging = True
                         OriginalElement = CType(SelectedNode.Tag, TLElement)
                         If Not IsNothing(SelectedNode.NextNode) Then
                             OriginalNextElement = CType(SelectedNode.NextNode.Tag, TLElement)
@@ -73,7 +73,7 @@ Partial Public Class GeometryDisplayClass
                     End If
                 Case HandleType.SplitRight
                     If e.Button = MouseButtons.Left Then
-                        HandleInfo.BoolClick = True
+                        HandleInfo.Dragging = True
                         OriginalElement = CType(SelectedNode.Tag, TLElement)
                         ' This handle assumes a following element exists. NextNode is read without
                         ' a Nothing check.
@@ -84,7 +84,7 @@ Partial Public Class GeometryDisplayClass
                     End If
                 Case HandleType.SplitLeft
                     If e.Button = MouseButtons.Left Then
-                        HandleInfo.BoolClick = True
+                        HandleInfo.Dragging = True
                         OriginalElement = CType(SelectedNode.Tag, TLElement)
                         ' This handle assumes a preceding element exists. PrevNode is read without
                         ' a Nothing check.
@@ -95,7 +95,7 @@ Partial Public Class GeometryDisplayClass
                     End If
                 Case HandleType.Driver
                     If e.Button = MouseButtons.Left Then
-                        HandleInfo.BoolClick = True
+                        HandleInfo.Dragging = True
                         MouseStartLocation = e.Location
                         ' Walks the rear enclosure elements and adds up their lengths to find the
                         ' one holding the driver position. With lengths 0.3 and 0.5, a position of
@@ -111,7 +111,7 @@ Partial Public Class GeometryDisplayClass
                     End If
                 Case HandleType.Tap
                     If e.Button = MouseButtons.Left Then
-                        HandleInfo.BoolClick = True
+                        HandleInfo.Dragging = True
                         MouseStartLocation = e.Location
                         ' Same length walk as for the driver handle, but for the tap position.
                         Dim tempLength As Double = 0
@@ -429,8 +429,8 @@ Partial Public Class GeometryDisplayClass
     Private Sub GeometryDisplayBox_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles GeometryDisplayBox.MouseUp
         GeometryDisplayBox.Cursor = Cursors.Arrow
 
-        If HandleInfo.BoolClick Then
-            HandleInfo.BoolClick = False
+        If HandleInfo.Dragging Then
+            HandleInfo.Dragging = False
 
             SendValues()
 

@@ -57,7 +57,7 @@ Partial Public Class GeometryDisplayClass
             End If
         End If
 
-        If HandleInfo.BoolClick = True Then
+        If HandleInfo.Dragging = True Then
             Select Case HandleInfo.HandleType
                 Case HandleType.Rotate
                     GeometryDisplayBox.Cursor = Cursors.Hand
@@ -438,11 +438,11 @@ Partial Public Class GeometryDisplayClass
         Else
             ' The hit flag is cleared before testing so that a handle left on the previous move
             ' does not stay active. The cursor and label are reset and then set only for a hit.
-            HandleInfo.Bool = False
+            HandleInfo.OnHandle = False
             CheckHandleLocation(MouseCurrentLocationS)
             GeometryDisplayBox.Cursor = Cursors.Arrow
             ToolStripStatusLabel1.Text = ""
-            If HandleInfo.Bool Then
+            If HandleInfo.OnHandle Then
                 Select Case HandleInfo.HandleType
                     Case HandleType.Rotate
                         GeometryDisplayBox.Cursor = Cursors.Hand
