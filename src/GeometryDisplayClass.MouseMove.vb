@@ -12,8 +12,7 @@ Partial Public Class GeometryDisplayClass
 
         MouseHasMoved = True
         Dim MouseCurrentLocationS As PointF = e.Location
-        Dim DrvrAbsOffset As PointF
-        Dim DrvrOffset As PointF
+        Dim Origin As PointF
         Dim EleOffset As PointF
         Dim AngleShift As Double
         Dim LengthShift As Double
@@ -36,14 +35,14 @@ Partial Public Class GeometryDisplayClass
         Dim ShiftLength As Double
         Dim LengthTotal As Double
         Dim MouseDist As Double
-        Dim IterNodeLength As Double
-        Dim AreaDiameter As Double
+        Dim HalfHeight As Double
+        Dim Area As Double
         Dim AreaRes2 As Double
 
         ' The pan is stored in pixels, so dividing by ScaleDivide puts it in model units alongside
         ' EleOffset. Every pixel comparison below multiplies the sum back by ScaleDivide.
-        DrvrAbsOffset.X = SettingsEdit.GeometryPanRight / ScaleDivide
-        DrvrAbsOffset.Y = SettingsEdit.GeometryPanUp / ScaleDivide
+        Origin.X = SettingsEdit.GeometryPanRight / ScaleDivide
+        Origin.Y = SettingsEdit.GeometryPanUp / ScaleDivide
 
         If Not IsNothing(SelectedNode) Then
             EleOffset = NewGetPosition(SelectedNode, TLGeometryEdit)
@@ -51,9 +50,9 @@ Partial Public Class GeometryDisplayClass
             ' Elements in the front branch are positioned from DriverPosition(1) scaled to model
             ' units, instead of from the pan offset.
             If Split(GetTreeString(SelectedNode), ".")(0) = "Front" Then
-                DrvrAbsOffset = DriverPosition(1)
-                DrvrAbsOffset.X = DrvrAbsOffset.X / ScaleDivide
-                DrvrAbsOffset.Y = DrvrAbsOffset.Y / ScaleDivide
+                Origin = DriverPosition(1)
+                Origin.X = Origin.X / ScaleDivide
+                Origin.Y = Origin.Y / ScaleDivide
             End If
         End If
 
@@ -66,11 +65,11 @@ Partial Public Class GeometryDisplayClass
                     ' = -1 and dy = 1 gives -45 + 180 = 135. Screen Y grows downward, so angles
                     ' run clockwise on screen. When dx is 0, the Single division gives an infinity
                     ' and Atan returns plus or minus 90.
-                    AngleShift = Rad2Deg(Math.Atan(CDbl((MouseCurrentLocationS.Y - ScaleDivide * (DrvrAbsOffset.Y + EleOffset.Y)) / (MouseCurrentLocationS.X - ScaleDivide * (DrvrAbsOffset.X + EleOffset.X)))))
-                    If MouseCurrentLocationS.X - (ScaleDivide * (DrvrAbsOffset.X + EleOffset.X)) < 0 Then
+                    AngleShift = Rad2Deg(Math.Atan(CDbl((MouseCurrentLocationS.Y - ScaleDivide * (Origin.Y + EleOffset.Y)) / (MouseCurrentLocationS.X - ScaleDivide * (Origin.X + EleOffset.X)))))
+                    If MouseCurrentLocationS.X - (ScaleDivide * (Origin.X + EleOffset.X)) < 0 Then
                         AngleShift += 180
 
-                    ElseIf MouseCurrentLocationS.Y - (ScaleDivide * (DrvrAbsOffset.Y + EleOffset.Y)) < 0 Then
+                    ElseIf MouseCurrentLocationS.Y - (ScaleDivide * (Origin.Y + EleOffset.Y)) < 0 Then
                         AngleShift += 360
 
                     End If
@@ -92,29 +91,29 @@ Partial Public Class GeometryDisplayClass
                 Case HandleType.Driver
                     ' The driver and tap always lie along the rear enclosure, so the pan offset
                     ' replaces any front-branch origin chosen above.
-                    DrvrAbsOffset.X = SettingsEdit.GeometryPanRight / ScaleDivide
-                    DrvrAbsOffset.Y = SettingsEdit.GeometryPanUp / ScaleDivide
+                    Origin.X = SettingsEdit.GeometryPanRight / ScaleDivide
+                    Origin.Y = SettingsEdit.GeometryPanUp / ScaleDivide
                     LengthShift = 0
                     OppAngle = 0
-                    For Each reardrvrnode As TreeNode In TLGeometryEdit.RearEnclosure.Nodes()
+                    For Each RearNode As TreeNode In TLGeometryEdit.RearEnclosure.Nodes
                         ' Both bounds are inclusive and the loop never exits early. A position
                         ' exactly on a joint therefore takes the later element. For example, with
                         ' lengths 10 and 20, position 10 picks the second element with ShiftLength
                         ' 0. If the position matches no element, EleOffset keeps its earlier value
                         ' and OppAngle stays 0.
-                        If DriverSetupEdit.DriverPosition >= LengthShift And DriverSetupEdit.DriverPosition <= LengthShift + CType(reardrvrnode.Tag(), TLElement).Length() Then
-                            EleOffset = NewGetPosition(reardrvrnode, TLGeometryEdit)
-                            OppAngle = CType(reardrvrnode.Tag(), TLElement).Angle()
+                        If DriverSetupEdit.DriverPosition >= LengthShift And DriverSetupEdit.DriverPosition <= LengthShift + CType(RearNode.Tag, TLElement).Length Then
+                            EleOffset = NewGetPosition(RearNode, TLGeometryEdit)
+                            OppAngle = CType(RearNode.Tag, TLElement).Angle
                             ShiftLength = DriverSetupEdit.DriverPosition - LengthShift
-                            GeometryDisplayBox.Cursor = getLengthCursor(reardrvrnode)
+                            GeometryDisplayBox.Cursor = getLengthCursor(RearNode)
                         End If
-                        LengthShift += CType(reardrvrnode.Tag(), TLElement).Length()
+                        LengthShift += CType(RearNode.Tag, TLElement).Length
                     Next
-                    CurAngle = Rad2Deg(Math.Atan(CDbl((MouseCurrentLocationS.Y - (ScaleDivide * (DrvrAbsOffset.Y + EleOffset.Y))) / (MouseCurrentLocationS.X - (ScaleDivide * (DrvrAbsOffset.X + EleOffset.X))))))
-                    If MouseCurrentLocationS.X - (ScaleDivide * (DrvrAbsOffset.X + EleOffset.X)) < 0 Then
+                    CurAngle = Rad2Deg(Math.Atan(CDbl((MouseCurrentLocationS.Y - (ScaleDivide * (Origin.Y + EleOffset.Y))) / (MouseCurrentLocationS.X - (ScaleDivide * (Origin.X + EleOffset.X))))))
+                    If MouseCurrentLocationS.X - (ScaleDivide * (Origin.X + EleOffset.X)) < 0 Then
                         CurAngle += 180
 
-                    ElseIf MouseCurrentLocationS.Y - (ScaleDivide * (DrvrAbsOffset.Y + EleOffset.Y)) < 0 Then
+                    ElseIf MouseCurrentLocationS.Y - (ScaleDivide * (Origin.Y + EleOffset.Y)) < 0 Then
                         CurAngle += 360
 
                     End If
@@ -122,7 +121,7 @@ Partial Public Class GeometryDisplayClass
                     ' MouseDist times the cosine of the angle difference projects the mouse offset
                     ' onto the element's direction. That gives the distance along the element from
                     ' its start.
-                    MouseDist = Sqrt((MouseCurrentLocationS.X - ScaleDivide * (DrvrAbsOffset.X + EleOffset.X)) ^ 2 + (MouseCurrentLocationS.Y - ScaleDivide * (DrvrAbsOffset.Y + EleOffset.Y)) ^ 2) / ScaleDivide
+                    MouseDist = Sqrt((MouseCurrentLocationS.X - ScaleDivide * (Origin.X + EleOffset.X)) ^ 2 + (MouseCurrentLocationS.Y - ScaleDivide * (Origin.Y + EleOffset.Y)) ^ 2) / ScaleDivide
                     CurAngle2 = CurAngle - OppAngle
                     OppAngle2 = MouseDist * Cos(Deg2Rad(CurAngle2))
                     ' DriverPosition minus ShiftLength is the cumulative length where the
@@ -146,8 +145,8 @@ Partial Public Class GeometryDisplayClass
                     End If
 
                     LengthTotal = 0
-                    For Each reardrvrnode As TreeNode In TLGeometryEdit.RearEnclosure.Nodes()
-                        LengthTotal += CType(reardrvrnode.Tag(), TLElement).Length()
+                    For Each RearNode As TreeNode In TLGeometryEdit.RearEnclosure.Nodes
+                        LengthTotal += CType(RearNode.Tag, TLElement).Length
                     Next
                     If LengthShift > LengthTotal Then
                         LengthShift = LengthTotal
@@ -159,31 +158,31 @@ Partial Public Class GeometryDisplayClass
                         UpdateImage()
                     End If
                 Case HandleType.Tap
-                    DrvrAbsOffset.X = SettingsEdit.GeometryPanRight / ScaleDivide
-                    DrvrAbsOffset.Y = SettingsEdit.GeometryPanUp / ScaleDivide
+                    Origin.X = SettingsEdit.GeometryPanRight / ScaleDivide
+                    Origin.Y = SettingsEdit.GeometryPanUp / ScaleDivide
                     LengthShift = 0
                     OppAngle = 0
 
-                    For Each reardrvrnode As TreeNode In TLGeometryEdit.RearEnclosure.Nodes()
-                        If DriverSetupEdit.TapPosition >= LengthShift And DriverSetupEdit.TapPosition <= LengthShift + CType(reardrvrnode.Tag(), TLElement).Length() Then
-                            EleOffset = NewGetPosition(reardrvrnode, TLGeometryEdit)
-                            OppAngle = CType(reardrvrnode.Tag(), TLElement).Angle()
+                    For Each RearNode As TreeNode In TLGeometryEdit.RearEnclosure.Nodes
+                        If DriverSetupEdit.TapPosition >= LengthShift And DriverSetupEdit.TapPosition <= LengthShift + CType(RearNode.Tag, TLElement).Length Then
+                            EleOffset = NewGetPosition(RearNode, TLGeometryEdit)
+                            OppAngle = CType(RearNode.Tag, TLElement).Angle
                             ShiftLength = DriverSetupEdit.TapPosition - LengthShift
-                            GeometryDisplayBox.Cursor = getLengthCursor(reardrvrnode)
+                            GeometryDisplayBox.Cursor = getLengthCursor(RearNode)
                         End If
-                        LengthShift += CType(reardrvrnode.Tag(), TLElement).Length()
+                        LengthShift += CType(RearNode.Tag, TLElement).Length
                     Next
 
-                    CurAngle = Rad2Deg(Math.Atan(CDbl((MouseCurrentLocationS.Y - (ScaleDivide * (DrvrAbsOffset.Y + EleOffset.Y))) / (MouseCurrentLocationS.X - (ScaleDivide * (DrvrAbsOffset.X + EleOffset.X))))))
-                    If MouseCurrentLocationS.X - (ScaleDivide * (DrvrAbsOffset.X + EleOffset.X)) < 0 Then
+                    CurAngle = Rad2Deg(Math.Atan(CDbl((MouseCurrentLocationS.Y - (ScaleDivide * (Origin.Y + EleOffset.Y))) / (MouseCurrentLocationS.X - (ScaleDivide * (Origin.X + EleOffset.X))))))
+                    If MouseCurrentLocationS.X - (ScaleDivide * (Origin.X + EleOffset.X)) < 0 Then
                         CurAngle += 180
 
-                    ElseIf MouseCurrentLocationS.Y - (ScaleDivide * (DrvrAbsOffset.Y + EleOffset.Y)) < 0 Then
+                    ElseIf MouseCurrentLocationS.Y - (ScaleDivide * (Origin.Y + EleOffset.Y)) < 0 Then
                         CurAngle += 360
 
                     End If
 
-                    MouseDist = Sqrt((MouseCurrentLocationS.X - ScaleDivide * (DrvrAbsOffset.X + EleOffset.X)) ^ 2 + (MouseCurrentLocationS.Y - ScaleDivide * (DrvrAbsOffset.Y + EleOffset.Y)) ^ 2) / ScaleDivide
+                    MouseDist = Sqrt((MouseCurrentLocationS.X - ScaleDivide * (Origin.X + EleOffset.X)) ^ 2 + (MouseCurrentLocationS.Y - ScaleDivide * (Origin.Y + EleOffset.Y)) ^ 2) / ScaleDivide
                     CurAngle2 = CurAngle - OppAngle
                     OppAngle2 = MouseDist * Cos(Deg2Rad(CurAngle2))
                     LengthShift = DriverSetupEdit.TapPosition + (OppAngle2 - ShiftLength)
@@ -199,8 +198,8 @@ Partial Public Class GeometryDisplayClass
 
 
                     LengthTotal = 0
-                    For Each reardrvrnode As TreeNode In TLGeometryEdit.RearEnclosure.Nodes()
-                        LengthTotal += CType(reardrvrnode.Tag(), TLElement).Length()
+                    For Each RearNode As TreeNode In TLGeometryEdit.RearEnclosure.Nodes
+                        LengthTotal += CType(RearNode.Tag, TLElement).Length
                     Next
                     If LengthShift > LengthTotal Then
                         LengthShift = LengthTotal
@@ -214,17 +213,17 @@ Partial Public Class GeometryDisplayClass
 
                 Case HandleType.Length
                     GeometryDisplayBox.Cursor = getLengthCursor(SelectedNode)
-                    CurAngle2 = Rad2Deg(Math.Atan(CDbl((MouseCurrentLocationS.Y - ScaleDivide * (DrvrAbsOffset.Y + EleOffset.Y)) / (MouseCurrentLocationS.X - ScaleDivide * (DrvrAbsOffset.X + EleOffset.X)))))
-                    If MouseCurrentLocationS.X - (ScaleDivide * (DrvrAbsOffset.X + EleOffset.X)) < 0 Then
+                    CurAngle2 = Rad2Deg(Math.Atan(CDbl((MouseCurrentLocationS.Y - ScaleDivide * (Origin.Y + EleOffset.Y)) / (MouseCurrentLocationS.X - ScaleDivide * (Origin.X + EleOffset.X)))))
+                    If MouseCurrentLocationS.X - (ScaleDivide * (Origin.X + EleOffset.X)) < 0 Then
                         CurAngle2 += 180
 
-                    ElseIf MouseCurrentLocationS.Y - (ScaleDivide * (DrvrAbsOffset.Y + EleOffset.Y)) < 0 Then
+                    ElseIf MouseCurrentLocationS.Y - (ScaleDivide * (Origin.Y + EleOffset.Y)) < 0 Then
                         CurAngle2 += 360
 
                     End If
-                    CurEleLength2 = Sqrt((MouseCurrentLocationS.X - ScaleDivide * (DrvrAbsOffset.X + EleOffset.X)) ^ 2 + (MouseCurrentLocationS.Y - ScaleDivide * (DrvrAbsOffset.Y + EleOffset.Y)) ^ 2) / ScaleDivide
-                    OppAngle2 = CDbl(CurAngle2 - CType(SelectedNode.Tag(), TLElement).Angle)
-                    NewLength = CDbl(CurEleLength2 * Cos(Deg2Rad(OppAngle2)))
+                    CurEleLength2 = Sqrt((MouseCurrentLocationS.X - ScaleDivide * (Origin.X + EleOffset.X)) ^ 2 + (MouseCurrentLocationS.Y - ScaleDivide * (Origin.Y + EleOffset.Y)) ^ 2) / ScaleDivide
+                    OppAngle2 = CurAngle2 - CType(SelectedNode.Tag, TLElement).Angle
+                    NewLength = CurEleLength2 * Cos(Deg2Rad(OppAngle2))
                     NewLength = ConvertLength(1, SettingsEdit.DisplayLengthUnit, NewLength)
                     LengthRes = 100 / 10 ^ SettingsEdit.DisplayLengthPrecision
                     NewLength = Round(NewLength / LengthRes, 0) * LengthRes
@@ -273,36 +272,36 @@ Partial Public Class GeometryDisplayClass
                     End If
                 Case HandleType.StartArea
                     GeometryDisplayBox.Cursor = getAreaCursor(SelectedNode)
-                    MouseDist = Sqrt((MouseCurrentLocationS.X - ScaleDivide * (DrvrAbsOffset.X + EleOffset.X)) ^ 2 + (MouseCurrentLocationS.Y - ScaleDivide * (DrvrAbsOffset.Y + EleOffset.Y)) ^ 2) / ScaleDivide
+                    MouseDist = Sqrt((MouseCurrentLocationS.X - ScaleDivide * (Origin.X + EleOffset.X)) ^ 2 + (MouseCurrentLocationS.Y - ScaleDivide * (Origin.Y + EleOffset.Y)) ^ 2) / ScaleDivide
                     ' The ratio is dx/dy, not dy/dx, so this angle is measured from the Y axis.
                     ' The quadrant corrections below are therefore keyed on dy first and use > 0
                     ' instead of < 0.
-                    CurAngle = Rad2Deg(Math.Atan(CDbl((MouseCurrentLocationS.X - ScaleDivide * (DrvrAbsOffset.X + EleOffset.X)) / (MouseCurrentLocationS.Y - ScaleDivide * (DrvrAbsOffset.Y + EleOffset.Y)))))
-                    If MouseCurrentLocationS.Y - (ScaleDivide * (DrvrAbsOffset.Y + EleOffset.Y)) > 0 Then
+                    CurAngle = Rad2Deg(Math.Atan(CDbl((MouseCurrentLocationS.X - ScaleDivide * (Origin.X + EleOffset.X)) / (MouseCurrentLocationS.Y - ScaleDivide * (Origin.Y + EleOffset.Y)))))
+                    If MouseCurrentLocationS.Y - (ScaleDivide * (Origin.Y + EleOffset.Y)) > 0 Then
                         CurAngle += 180
 
-                    ElseIf MouseCurrentLocationS.X - (ScaleDivide * (DrvrAbsOffset.X + EleOffset.X)) > 0 Then
+                    ElseIf MouseCurrentLocationS.X - (ScaleDivide * (Origin.X + EleOffset.X)) > 0 Then
                         CurAngle += 360
 
                     End If
                     ' The difference between the element angle and the mouse angle projects the
                     ' mouse offset onto the element's perpendicular through its start. The result
                     ' is the handle's distance from the centreline.
-                    OppAngle = 360 - CType(SelectedNode.Tag(), TLElement).Angle()
+                    OppAngle = 360 - CType(SelectedNode.Tag, TLElement).Angle
                     OppAngle = OppAngle - CurAngle
-                    IterNodeLength = MouseDist * Cos(Deg2Rad(OppAngle))
+                    HalfHeight = MouseDist * Cos(Deg2Rad(OppAngle))
                     ' The perpendicular distance is doubled and multiplied by the enclosure width,
                     ' which makes it half the section height. For example, a distance of 5 with a
                     ' width of 20 gives an area of 200.
-                    AreaDiameter = IterNodeLength * 2 * TLGeometryEdit.Width
-                    AreaDiameter = ConvertArea(1, SettingsEdit.DisplayAreaUnit, AreaDiameter)
+                    Area = HalfHeight * 2 * TLGeometryEdit.Width
+                    Area = ConvertArea(1, SettingsEdit.DisplayAreaUnit, Area)
                     AreaRes = 100 / 10 ^ SettingsEdit.DisplayAreaPrecision
-                    AreaDiameter = Round(AreaDiameter / AreaRes, 0) * AreaRes
-                    If AreaDiameter <= AreaRes Then
-                        AreaDiameter = AreaRes
+                    Area = Round(Area / AreaRes, 0) * AreaRes
+                    If Area <= AreaRes Then
+                        Area = AreaRes
                     End If
-                    AreaShift = ConvertArea(SettingsEdit.DisplayAreaUnit, 1, AreaDiameter)
-                    ThisElement = SelectedNode.Tag()
+                    AreaShift = ConvertArea(SettingsEdit.DisplayAreaUnit, 1, Area)
+                    ThisElement = SelectedNode.Tag
                     If AreaShift <> ThisElement.StartArea Then
                         ThisElement.StartArea = AreaShift
 
@@ -359,7 +358,7 @@ Partial Public Class GeometryDisplayClass
                         End If
                         SelectedNode.Tag = ThisElement
 
-                        ToolStripStatusLabel1.Text = "Area: " & AreaDiameter.ToString & " " & UnitStringLength(SettingsEdit.DisplayAreaUnit) & "²"
+                        ToolStripStatusLabel1.Text = "Area: " & Area.ToString & " " & UnitStringLength(SettingsEdit.DisplayAreaUnit) & "²"
                         UpdateImage()
                     End If
 
@@ -370,29 +369,29 @@ Partial Public Class GeometryDisplayClass
                     ' The end-area handle is measured from the element's far end, which is the
                     ' start point plus Length along Angle. OppAngle below is therefore built in
                     ' the opposite order from the start-area case.
-                    StartPos.X = EleOffset.X + CType(SelectedNode.Tag(), TLElement).Length * Cos(Deg2Rad(CType(SelectedNode.Tag(), TLElement).Angle()))
-                    StartPos.Y = EleOffset.Y + CType(SelectedNode.Tag(), TLElement).Length * Sin(Deg2Rad(CType(SelectedNode.Tag(), TLElement).Angle()))
-                    MouseDist = Sqrt((MouseCurrentLocationS.X - ScaleDivide * (DrvrAbsOffset.X + StartPos.X)) ^ 2 + (MouseCurrentLocationS.Y - ScaleDivide * (DrvrAbsOffset.Y + StartPos.Y)) ^ 2) / ScaleDivide
-                    CurAngle = Rad2Deg(Math.Atan(CDbl((MouseCurrentLocationS.X - ScaleDivide * (DrvrAbsOffset.X + StartPos.X)) / (MouseCurrentLocationS.Y - ScaleDivide * (DrvrAbsOffset.Y + StartPos.Y)))))
-                    If MouseCurrentLocationS.Y - (ScaleDivide * (DrvrAbsOffset.Y + StartPos.Y)) > 0 Then
+                    StartPos.X = EleOffset.X + CType(SelectedNode.Tag, TLElement).Length * Cos(Deg2Rad(CType(SelectedNode.Tag, TLElement).Angle))
+                    StartPos.Y = EleOffset.Y + CType(SelectedNode.Tag, TLElement).Length * Sin(Deg2Rad(CType(SelectedNode.Tag, TLElement).Angle))
+                    MouseDist = Sqrt((MouseCurrentLocationS.X - ScaleDivide * (Origin.X + StartPos.X)) ^ 2 + (MouseCurrentLocationS.Y - ScaleDivide * (Origin.Y + StartPos.Y)) ^ 2) / ScaleDivide
+                    CurAngle = Rad2Deg(Math.Atan(CDbl((MouseCurrentLocationS.X - ScaleDivide * (Origin.X + StartPos.X)) / (MouseCurrentLocationS.Y - ScaleDivide * (Origin.Y + StartPos.Y)))))
+                    If MouseCurrentLocationS.Y - (ScaleDivide * (Origin.Y + StartPos.Y)) > 0 Then
                         CurAngle += 180
 
-                    ElseIf MouseCurrentLocationS.X - (ScaleDivide * (DrvrAbsOffset.X + StartPos.X)) > 0 Then
+                    ElseIf MouseCurrentLocationS.X - (ScaleDivide * (Origin.X + StartPos.X)) > 0 Then
                         CurAngle += 360
 
                     End If
                     OppAngle = 360 - CurAngle
-                    OppAngle = OppAngle - CType(SelectedNode.Tag(), TLElement).Angle()
-                    IterNodeLength = MouseDist * Cos(Deg2Rad(OppAngle))
-                    AreaDiameter = IterNodeLength * 2 * TLGeometryEdit.Width
-                    AreaDiameter = ConvertArea(1, SettingsEdit.DisplayAreaUnit, AreaDiameter)
+                    OppAngle = OppAngle - CType(SelectedNode.Tag, TLElement).Angle
+                    HalfHeight = MouseDist * Cos(Deg2Rad(OppAngle))
+                    Area = HalfHeight * 2 * TLGeometryEdit.Width
+                    Area = ConvertArea(1, SettingsEdit.DisplayAreaUnit, Area)
                     AreaRes = 100 / 10 ^ SettingsEdit.DisplayAreaPrecision
-                    AreaDiameter = Round(AreaDiameter / AreaRes, 0) * AreaRes
-                    If AreaDiameter <= AreaRes Then
-                        AreaDiameter = AreaRes
+                    Area = Round(Area / AreaRes, 0) * AreaRes
+                    If Area <= AreaRes Then
+                        Area = AreaRes
                     End If
-                    AreaShift = ConvertArea(SettingsEdit.DisplayAreaUnit, 1, AreaDiameter)
-                    ThisElement = SelectedNode.Tag()
+                    AreaShift = ConvertArea(SettingsEdit.DisplayAreaUnit, 1, Area)
+                    ThisElement = SelectedNode.Tag
                     If AreaShift <> ThisElement.EndArea Then
                         ThisElement.EndArea = AreaShift
 
@@ -419,7 +418,7 @@ Partial Public Class GeometryDisplayClass
                         SelectedNode.Tag = ThisElement
 
 
-                        ToolStripStatusLabel1.Text = "Area: " & AreaDiameter.ToString & " " & UnitStringLength(SettingsEdit.DisplayAreaUnit) & "²"
+                        ToolStripStatusLabel1.Text = "Area: " & Area.ToString & " " & UnitStringLength(SettingsEdit.DisplayAreaUnit) & "²"
                         UpdateImage()
                     End If
 
@@ -464,22 +463,22 @@ Partial Public Class GeometryDisplayClass
                         ToolStripStatusLabel1.Text = "Split"
                     Case HandleType.Driver
                         LengthShift = 0
-                        For Each reardrvrnode As TreeNode In TLGeometryEdit.RearEnclosure.Nodes()
-                            If DriverSetupEdit.DriverPosition >= LengthShift And DriverSetupEdit.DriverPosition <= LengthShift + CType(reardrvrnode.Tag(), TLElement).Length() Then
-                                GeometryDisplayBox.Cursor = getLengthCursor(reardrvrnode)
+                        For Each RearNode As TreeNode In TLGeometryEdit.RearEnclosure.Nodes
+                            If DriverSetupEdit.DriverPosition >= LengthShift And DriverSetupEdit.DriverPosition <= LengthShift + CType(RearNode.Tag, TLElement).Length Then
+                                GeometryDisplayBox.Cursor = getLengthCursor(RearNode)
                             End If
-                            LengthShift += CType(reardrvrnode.Tag(), TLElement).Length()
+                            LengthShift += CType(RearNode.Tag, TLElement).Length
                         Next
                         ToolStripStatusLabel1.Text = "Driver"
                     Case HandleType.Tap
                         ' The tap handle shows hover feedback only when the driver is tapped.
                         If DriverSetupEdit.Tapped Then
                             LengthShift = 0
-                            For Each reardrvrnode As TreeNode In TLGeometryEdit.RearEnclosure.Nodes()
-                                If DriverSetupEdit.TapPosition >= LengthShift And DriverSetupEdit.TapPosition <= LengthShift + CType(reardrvrnode.Tag(), TLElement).Length() Then
-                                    GeometryDisplayBox.Cursor = getLengthCursor(reardrvrnode)
+                            For Each RearNode As TreeNode In TLGeometryEdit.RearEnclosure.Nodes
+                                If DriverSetupEdit.TapPosition >= LengthShift And DriverSetupEdit.TapPosition <= LengthShift + CType(RearNode.Tag, TLElement).Length Then
+                                    GeometryDisplayBox.Cursor = getLengthCursor(RearNode)
                                 End If
-                                LengthShift += CType(reardrvrnode.Tag(), TLElement).Length()
+                                LengthShift += CType(RearNode.Tag, TLElement).Length
                             Next
                             ToolStripStatusLabel1.Text = "Tap"
                         End If
