@@ -230,9 +230,6 @@ Partial Public Class GeometryDisplayClass
 
         If Not (IsNothing(SelectedNode)) Then
 
-            CopyNode = Nothing             'Sets value to nothing so it will overwrite rather than adding muptiple copies of nodes via OR
-            CopyNode = New TreeNode
-
             CopyNode = CType(SelectedNode.Clone, TreeNode)
 
 
@@ -304,22 +301,18 @@ Partial Public Class GeometryDisplayClass
         ' An element added after an existing one continues from its end area at constant area and
         ' copies its length, open end, taper and stuffing. The first element keeps
         ' DefaultElement's values.
-        If NewTreeNode.Index > 0 Then   ' this 0 is a node index, not a length
+        If NewTreeNode.Index > 0 Then
             TempElement = CType(NewTreeNode.PrevNode.Tag, TLElement)
 
             NewElement.StartArea = TempElement.EndArea
             NewElement.EndArea = NewElement.StartArea
 
-            TempElement = CType(NewTreeNode.PrevNode.Tag, TLElement)
             NewElement.Length = TempElement.Length
 
-            TempElement = CType(NewTreeNode.PrevNode.Tag, TLElement)
             NewElement.OpenEnd = TempElement.OpenEnd
 
-            TempElement = CType(NewTreeNode.PrevNode.Tag, TLElement)
             NewElement.Taper = TempElement.Taper
 
-            TempElement = CType(NewTreeNode.PrevNode.Tag, TLElement)
             NewElement.StuffingDensity = TempElement.StuffingDensity
 
         End If
@@ -354,22 +347,18 @@ Partial Public Class GeometryDisplayClass
         NewTreeNode = TLGeometryEdit.FrontEnclosure.Nodes.Add("-")
         NewElement = DefaultElement
 
-        If NewTreeNode.Index > 0 Then   ' this 0 is a node index, not a length
+        If NewTreeNode.Index > 0 Then
             TempElement = CType(NewTreeNode.PrevNode.Tag, TLElement)
 
             NewElement.StartArea = TempElement.EndArea
             NewElement.EndArea = NewElement.StartArea
 
-            TempElement = CType(NewTreeNode.PrevNode.Tag, TLElement)
             NewElement.Length = TempElement.Length
 
-            TempElement = CType(NewTreeNode.PrevNode.Tag, TLElement)
             NewElement.OpenEnd = TempElement.OpenEnd
 
-            TempElement = CType(NewTreeNode.PrevNode.Tag, TLElement)
             NewElement.Taper = TempElement.Taper
 
-            TempElement = CType(NewTreeNode.PrevNode.Tag, TLElement)
             NewElement.StuffingDensity = TempElement.StuffingDensity
 
         End If
@@ -394,7 +383,6 @@ Partial Public Class GeometryDisplayClass
 
     Private Sub NewBranch()
         Dim NewElement As TLElement
-        Dim ThisElement As TLElement
         Dim NewNode As TreeNode
 
         If Not (IsNothing(SelectedNode)) Then
@@ -405,11 +393,10 @@ Partial Public Class GeometryDisplayClass
                 NewNode = SelectedNode.Nodes.Add("-")
 
                 NewElement = CType(SelectedNode.Tag, TLElement)
-                ThisElement = CType(SelectedNode.Tag, TLElement)
 
                 ' The branch copies the element turned by a right angle: 0 becomes 90, 90 becomes
                 ' 0, 180 becomes 90.
-                If ThisElement.Angle < 90 Then
+                If NewElement.Angle < 90 Then
                     NewElement.Angle = CType(SelectedNode.Tag, TLElement).Angle + 90
 
                 Else
@@ -455,11 +442,9 @@ Partial Public Class GeometryDisplayClass
 
     ' Driver And Tap
     Private Sub GeometryDisplayBox_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles GeometryDisplayBox.MouseWheel
-        Dim MouseScrollValueNoClickNeeded As Integer = CInt(e.Delta)
-
         ' One standard wheel notch has a Delta of 120, changing the scale by 0.6. Scrolling
         ' forward shrinks GeometryScale, e.g. from 4 to 3.4.
-        SettingsEdit.GeometryScale -= 0.005F * MouseScrollValueNoClickNeeded
+        SettingsEdit.GeometryScale -= 0.005F * e.Delta
         ' The floor keeps the scale positive however far the wheel turns.
         If SettingsEdit.GeometryScale < 0.001 Then
             SettingsEdit.GeometryScale = 0.001

@@ -182,7 +182,7 @@ Partial Public Class GeometryDisplayClass
     ''' </summary>
     Private Sub RecursiveVolumeLength(ByVal n As TreeNode)
         Volume += CType(n.Tag, TLElement).Volume
-        Length += +CType(n.Tag, TLElement).Length
+        Length += CType(n.Tag, TLElement).Length
         Dim p As TreeNode
         For Each p In n.Nodes
             RecursiveVolumeLength(p)

@@ -58,7 +58,7 @@ Partial Public Class GeometryDisplayClass
             RoundingAccuracy = 100 / 10 ^ SettingsEdit.DisplayLengthPrecision
 
             ' Math.Round sends halves to the even step, so 2.5 steps becomes 2.
-            LengthDisplayNew = CDbl(Math.Round(LengthDisplayNew / RoundingAccuracy, 0)) * RoundingAccuracy
+            LengthDisplayNew = Math.Round(LengthDisplayNew / RoundingAccuracy, 0) * RoundingAccuracy
 
             If LengthDisplayNew < RoundingAccuracy Then LengthDisplayNew = RoundingAccuracy 'Prevent splits outside the TL
             ' The limits use OrigFirst and OrigSecond rather than the current elements, so every
@@ -196,7 +196,7 @@ Partial Public Class GeometryDisplayClass
             If Mouse.X > LengthCoord.X - HandleSize And Mouse.X < LengthCoord.X + HandleSize _
             And Mouse.Y > LengthCoord.Y - HandleSize And Mouse.Y < LengthCoord.Y + HandleSize Then
                 HandleInfo.OnHandle = True
-                HandleInfo.HandleType = HandleType.[Length]
+                HandleInfo.HandleType = HandleType.Length
             ElseIf _
                 Mouse.X > BodyRotateCoord.X - HandleSize And Mouse.X < BodyRotateCoord.X + HandleSize _
                 And Mouse.Y > BodyRotateCoord.Y - HandleSize And Mouse.Y < BodyRotateCoord.Y + HandleSize Then

@@ -178,7 +178,6 @@ Partial Public Class GeometryDisplayClass
         Dim Y As Single
         Dim CheckPoint(3) As PointF
         Dim XY() As PointF
-        Dim XYLevel As TLElement
         ReDim XY(3)
         Dim Angle As Double
         X = MouseCurrentLocation.X - MouseStartLocation.X
@@ -227,12 +226,10 @@ Partial Public Class GeometryDisplayClass
         CheckPoint(0).Y = ScaleDivide * (PanvalueElement.Y + CSng(ElementPosition.Y + 0.5 * (CurElementLevel.StartArea / TLGeometryEdit.Width) * Math.Cos(Deg2Rad(Angle))))
         CheckPoint(1).X = ScaleDivide * (PanvalueElement.X + CSng(ElementPosition.X + 0.5 * (CurElementLevel.StartArea / TLGeometryEdit.Width) * Math.Sin(Deg2Rad(Angle))))
         CheckPoint(1).Y = ScaleDivide * (PanvalueElement.Y + CSng(ElementPosition.Y - 0.5 * (CurElementLevel.StartArea / TLGeometryEdit.Width) * Math.Cos(Deg2Rad(Angle))))
-        XYLevel = Node.Tag
-        CheckPoint(2).X = ScaleDivide * (PanvalueElement.X + CSng(ElementPosition.X + XYLevel.Length * Math.Cos(Deg2Rad(Angle)) + 0.5 * (CurElementLevel.EndArea / TLGeometryEdit.Width) * Math.Sin(Deg2Rad(Angle))))
-        CheckPoint(2).Y = ScaleDivide * (PanvalueElement.Y + CSng(ElementPosition.Y + XYLevel.Length * Math.Sin(Deg2Rad(Angle)) - 0.5 * (CurElementLevel.EndArea / TLGeometryEdit.Width) * Math.Cos(Deg2Rad(Angle))))
-        CheckPoint(3).X = ScaleDivide * (PanvalueElement.X + CSng(ElementPosition.X + XYLevel.Length * Math.Cos(Deg2Rad(Angle)) - 0.5 * (CurElementLevel.EndArea / TLGeometryEdit.Width) * Math.Sin(Deg2Rad(Angle))))
-        XYLevel = Node.Tag
-        CheckPoint(3).Y = ScaleDivide * (PanvalueElement.Y + CSng(ElementPosition.Y + XYLevel.Length * Math.Sin(Deg2Rad(Angle)) + 0.5 * (CurElementLevel.EndArea / TLGeometryEdit.Width) * Math.Cos(Deg2Rad(Angle))))
+        CheckPoint(2).X = ScaleDivide * (PanvalueElement.X + CSng(ElementPosition.X + CurElementLevel.Length * Math.Cos(Deg2Rad(Angle)) + 0.5 * (CurElementLevel.EndArea / TLGeometryEdit.Width) * Math.Sin(Deg2Rad(Angle))))
+        CheckPoint(2).Y = ScaleDivide * (PanvalueElement.Y + CSng(ElementPosition.Y + CurElementLevel.Length * Math.Sin(Deg2Rad(Angle)) - 0.5 * (CurElementLevel.EndArea / TLGeometryEdit.Width) * Math.Cos(Deg2Rad(Angle))))
+        CheckPoint(3).X = ScaleDivide * (PanvalueElement.X + CSng(ElementPosition.X + CurElementLevel.Length * Math.Cos(Deg2Rad(Angle)) - 0.5 * (CurElementLevel.EndArea / TLGeometryEdit.Width) * Math.Sin(Deg2Rad(Angle))))
+        CheckPoint(3).Y = ScaleDivide * (PanvalueElement.Y + CSng(ElementPosition.Y + CurElementLevel.Length * Math.Sin(Deg2Rad(Angle)) + 0.5 * (CurElementLevel.EndArea / TLGeometryEdit.Width) * Math.Cos(Deg2Rad(Angle))))
         ' A segment is picked only if all four corners lie inside the rectangle, so a partly
         ' covered segment is not selected. The last match found stays as SelectedNode.
         If PointInPolygonNew2D(XY, CheckPoint(0)) And PointInPolygonNew2D(XY, CheckPoint(1)) And PointInPolygonNew2D(XY, CheckPoint(2)) And PointInPolygonNew2D(XY, CheckPoint(3)) Then
@@ -288,7 +285,6 @@ Partial Public Class GeometryDisplayClass
         Dim ElementPosition As PointF
         Dim Items() As String = Split(GetTreeString(Node), ".")
         Dim CurElementLevel As TLElement
-        Dim XYLevel As TLElement
         ' Front segments use the driver position as their origin instead of the geometry pan.
         If Items(0) = "Front" Then
             PanvalueElement = DriverPosition(1)
@@ -302,12 +298,10 @@ Partial Public Class GeometryDisplayClass
         XY(0).Y = ScaleDivide * (PanvalueElement.Y + CSng(ElementPosition.Y + 0.5 * (CurElementLevel.StartArea / TLGeometryEdit.Width) * Math.Cos(Deg2Rad(Angle))))
         XY(1).X = ScaleDivide * (PanvalueElement.X + CSng(ElementPosition.X + 0.5 * (CurElementLevel.StartArea / TLGeometryEdit.Width) * Math.Sin(Deg2Rad(Angle))))
         XY(1).Y = ScaleDivide * (PanvalueElement.Y + CSng(ElementPosition.Y - 0.5 * (CurElementLevel.StartArea / TLGeometryEdit.Width) * Math.Cos(Deg2Rad(Angle))))
-        XYLevel = Node.Tag
-        XY(2).X = ScaleDivide * (PanvalueElement.X + CSng(ElementPosition.X + XYLevel.Length * Math.Cos(Deg2Rad(Angle)) + 0.5 * (CurElementLevel.EndArea / TLGeometryEdit.Width) * Math.Sin(Deg2Rad(Angle))))
-        XY(2).Y = ScaleDivide * (PanvalueElement.Y + CSng(ElementPosition.Y + XYLevel.Length * Math.Sin(Deg2Rad(Angle)) - 0.5 * (CurElementLevel.EndArea / TLGeometryEdit.Width) * Math.Cos(Deg2Rad(Angle))))
-        XY(3).X = ScaleDivide * (PanvalueElement.X + CSng(ElementPosition.X + XYLevel.Length * Math.Cos(Deg2Rad(Angle)) - 0.5 * (CurElementLevel.EndArea / TLGeometryEdit.Width) * Math.Sin(Deg2Rad(Angle))))
-        XYLevel = Node.Tag
-        XY(3).Y = ScaleDivide * (PanvalueElement.Y + CSng(ElementPosition.Y + XYLevel.Length * Math.Sin(Deg2Rad(Angle)) + 0.5 * (CurElementLevel.EndArea / TLGeometryEdit.Width) * Math.Cos(Deg2Rad(Angle))))
+        XY(2).X = ScaleDivide * (PanvalueElement.X + CSng(ElementPosition.X + CurElementLevel.Length * Math.Cos(Deg2Rad(Angle)) + 0.5 * (CurElementLevel.EndArea / TLGeometryEdit.Width) * Math.Sin(Deg2Rad(Angle))))
+        XY(2).Y = ScaleDivide * (PanvalueElement.Y + CSng(ElementPosition.Y + CurElementLevel.Length * Math.Sin(Deg2Rad(Angle)) - 0.5 * (CurElementLevel.EndArea / TLGeometryEdit.Width) * Math.Cos(Deg2Rad(Angle))))
+        XY(3).X = ScaleDivide * (PanvalueElement.X + CSng(ElementPosition.X + CurElementLevel.Length * Math.Cos(Deg2Rad(Angle)) - 0.5 * (CurElementLevel.EndArea / TLGeometryEdit.Width) * Math.Sin(Deg2Rad(Angle))))
+        XY(3).Y = ScaleDivide * (PanvalueElement.Y + CSng(ElementPosition.Y + CurElementLevel.Length * Math.Sin(Deg2Rad(Angle)) + 0.5 * (CurElementLevel.EndArea / TLGeometryEdit.Width) * Math.Cos(Deg2Rad(Angle))))
         If PointInPolygonNew2D(XY, Mouse) Then
             Return True
         Else

@@ -263,7 +263,6 @@ Partial Public Class GeometryDisplayClass
             Dim ExponentialTaperMenu As New ToolStripMenuItem("Exponential")
             TaperMenu.DropDownItems.Add(ExponentialTaperMenu)
             ExponentialTaperMenu.Tag = MenuChoiceType.ExponentialTaper
-            element = CType(SelectedNode.Tag, TLElement)
             If element.Taper = 2 Then
                 ExponentialTaperMenu.Checked = True
             End If
@@ -272,7 +271,6 @@ Partial Public Class GeometryDisplayClass
             Dim ConicalTaperMenu As New ToolStripMenuItem("Conical")
             TaperMenu.DropDownItems.Add(ConicalTaperMenu)
             ConicalTaperMenu.Tag = MenuChoiceType.ConicalTaper
-            element = CType(SelectedNode.Tag, TLElement)
             If element.Taper = 3 Then
                 ConicalTaperMenu.Checked = True
             End If
@@ -300,7 +298,6 @@ Partial Public Class GeometryDisplayClass
             OpenMenu.ShortcutKeyDisplayString = "O"
             BoundaryMenu.DropDownItems.Add(OpenMenu)
             OpenMenu.Tag = MenuChoiceType.OpenBoundary
-            element = CType(SelectedNode.Tag, TLElement)
             If element.OpenEnd = True Then
                 OpenMenu.Checked = True
             End If
@@ -310,7 +307,6 @@ Partial Public Class GeometryDisplayClass
             ClosedMenu.ShortcutKeyDisplayString = "C"
             BoundaryMenu.DropDownItems.Add(ClosedMenu)
             ClosedMenu.Tag = MenuChoiceType.ClosedBoundary
-            element = CType(SelectedNode.Tag, TLElement)
             If element.OpenEnd = False Then
                 ClosedMenu.Checked = True
             End If
@@ -328,7 +324,6 @@ Partial Public Class GeometryDisplayClass
             StuffingMenu.DropDownItems.Add(NoneMenu)
             NoneMenu.Tag = MenuChoiceType.NoneStuffing
             AddHandler NoneMenu.Click, AddressOf menuChoice
-            element = CType(SelectedNode.Tag, TLElement)
             ' Stuffing presets are matched by exact Double equality. A custom density that equals
             ' none of them leaves every entry unchecked, and Custom itself is never checked.
             If element.StuffingDensity = 0.0 Then
@@ -339,7 +334,6 @@ Partial Public Class GeometryDisplayClass
             StuffingMenu.DropDownItems.Add(LightMenu)
             LightMenu.Tag = MenuChoiceType.LightStuffing
             AddHandler LightMenu.Click, AddressOf menuChoice
-            element = CType(SelectedNode.Tag, TLElement)
             If element.StuffingDensity = LightStuffing Then
                 LightMenu.Checked = True
             End If
@@ -348,7 +342,6 @@ Partial Public Class GeometryDisplayClass
             StuffingMenu.DropDownItems.Add(MediumMenu)
             MediumMenu.Tag = MenuChoiceType.MediumStuffing
             AddHandler MediumMenu.Click, AddressOf menuChoice
-            element = CType(SelectedNode.Tag, TLElement)
             If element.StuffingDensity = MediumStuffing Then
                 MediumMenu.Checked = True
             End If
@@ -357,7 +350,6 @@ Partial Public Class GeometryDisplayClass
             StuffingMenu.DropDownItems.Add(HeavyMenu)
             HeavyMenu.Tag = MenuChoiceType.HeavyStuffing
             AddHandler HeavyMenu.Click, AddressOf menuChoice
-            element = CType(SelectedNode.Tag, TLElement)
             If element.StuffingDensity = HeavyStuffing Then
                 HeavyMenu.Checked = True
             End If
