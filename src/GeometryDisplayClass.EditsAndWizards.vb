@@ -546,8 +546,8 @@ Partial Public Class GeometryDisplayClass
         Dim Lsd As Double
         Dim Lam As Double
         Dim Sl As Double
-        Dim Sd As Double
-        Dim So As Double
+        Dim EndArea As Double
+        Dim LineLength As Double
         Dim Yb As Double
         Dim F34 As Double
         Dim Dlin As Double
@@ -564,20 +564,19 @@ Partial Public Class GeometryDisplayClass
         ' pipe length equals Ro and F34 is 0.97145 · Rd.
         Lam = (0.18 * (Math.Log(SlSo))) + 1
         Lpipe = Lam * Ro
-        F34 = 0.9714499999999999 * Rd * ((-0.359 * Math.Log(SlSo)) + 1)
+        F34 = 0.97145 * Rd * ((-0.359 * Math.Log(SlSo)) + 1)
         Yb = (-1.0574 * (DriverEdit.Qts ^ 3)) + (2.0457 * (DriverEdit.Qts ^ 2)) - (1.3797 * (DriverEdit.Qts)) + 0.3886
         Sl = DensityofAir() * SettingsEdit.SpeedOfSound * (DriverEdit.Sd ^ 2) * F34 * Yb * DriverEdit.Re / (DriverEdit.Bl(SettingsEdit.SpeedOfSound) ^ 2)
-        ' Template takes Sl as the start area and Sd as the end area, so the end area is SlSo
-        ' times the start area. So is passed as the element length.
-        Sd = SlSo * Sl
-        ' Subtracts 0.6 times the radius of a circle with area Sd, as an end correction.
-        So = Lpipe - (0.6 * Math.Sqrt(Sd / Math.PI))
+        ' The end area is SlSo times the start area Sl.
+        EndArea = SlSo * Sl
+        ' Subtracts 0.6 times the radius of a circle with the end area, as an end correction.
+        LineLength = Lpipe - (0.6 * Math.Sqrt(EndArea / Math.PI))
         ' Side of a square with area Sl, used as the enclosure width.
         Dlin = Math.Sqrt(Sl)
         ' At SlSo 1 the divisor is 2.9765, putting the driver at about Lpipe / 2.98.
         Lsd = Lpipe / ((0.0091 * (SlSo ^ 2)) - (0.1314 * (SlSo)) + 3.0988)
 
-        Template(Dlin, So, Sl, Sd, Lsd, True)
+        Template(Dlin, LineLength, Sl, EndArea, Lsd, True)
 
     End Sub
 
@@ -625,11 +624,11 @@ Partial Public Class GeometryDisplayClass
         Dim L As Double
         Dim Fl As Double
         Dim Qtc As Double
-        Dim SLowerPipe As Treenode
-        Dim SUpperPipe As Treenode
-        Dim TLElementf As TLElement
-        Dim TLElementl As TLElement
-        Dim TLElementu As TLElement
+        Dim SLowerPipe As TreeNode
+        Dim SUpperPipe As TreeNode
+        Dim FrontElement As TLElement
+        Dim UpperElement As TLElement
+        Dim LowerElement As TLElement
         Dim Rms As Double
 
         ' Enable front enclosure
@@ -651,7 +650,7 @@ Partial Public Class GeometryDisplayClass
 
         ' Construct box treeview
 
-        With TLElementf
+        With FrontElement
             ' The front chamber is a closed cube of volume Vb, turned to 180 degrees.
             .Length = Vb ^ (1.0# / 3.0#)
             .StartArea = Vb ^ (2.0# / 3.0#)
@@ -666,14 +665,14 @@ Partial Public Class GeometryDisplayClass
         TLGeometryEdit.FrontEnclosure.Nodes.Clear()
         TLGeometryEdit.FrontEnclosure.Tag = "Front"
         SLowerPipe = TLGeometryEdit.FrontEnclosure.Nodes.Add("")
-        SLowerPipe.Tag = TLElementf
+        SLowerPipe.Tag = FrontElement
 
 
         ' Enable rear enclosure
         L = DriverEdit.Vas * (2 * Qtc * DriverEdit.Qts) ^ 2
         Fl = Qtc * (DriverEdit.Fs / DriverEdit.Qts)
 
-        With TLElementu
+        With LowerElement
 
             .Length = L / (Vb ^ (2.0# / 3.0#))
             .StartArea = Vb ^ (2.0# / 3.0#)
@@ -692,7 +691,7 @@ Partial Public Class GeometryDisplayClass
         ' 2πFl)² · Sl / L. Then 1.463 · Rms is taken off as end correction.
         So = (((SettingsEdit.SpeedOfSound / (2 * Math.PI * Fl)) ^ 2) * (Sl / L)) - (1.463 * Rms)
 
-        With TLElementl
+        With UpperElement
             .Length = So
             .StartArea = Sl
             .EndArea = Sl
@@ -707,10 +706,10 @@ Partial Public Class GeometryDisplayClass
         TLGeometryEdit.RearEnclosure.Nodes.Clear()
 
         SLowerPipe = TLGeometryEdit.RearEnclosure.Nodes.Add("")
-        SLowerPipe.Tag = TLElementu
+        SLowerPipe.Tag = LowerElement
 
         SUpperPipe = TLGeometryEdit.RearEnclosure.Nodes.Add("")
-        SUpperPipe.Tag = TLElementl
+        SUpperPipe.Tag = UpperElement
 
         UpdateImage()
         SendValues()
@@ -807,10 +806,9 @@ Partial Public Class GeometryDisplayClass
 
     ''' <summary>
     ''' Replaces the whole layout. It clears tapping, leaves the front enclosure empty and puts one
-    ''' element with taper 1 and stuffing 0.16 in the rear. Parameter so becomes the start area and
-    ''' sl the end area.
+    ''' element with taper 1 and stuffing 0.16 in the rear.
     ''' </summary>
-    Private Sub Template(ByVal depth As Double, ByVal length As Double, ByVal so As Double, ByVal sl As Double, ByVal driverpos As Double, ByVal open As Boolean)
+    Private Sub Template(ByVal depth As Double, ByVal length As Double, ByVal startArea As Double, ByVal endArea As Double, ByVal driverpos As Double, ByVal open As Boolean)
 
 
         Dim TLElement As TLElement
@@ -826,8 +824,8 @@ Partial Public Class GeometryDisplayClass
 
         With TLElement
             .Length = length
-            .StartArea = so
-            .EndArea = sl
+            .StartArea = startArea
+            .EndArea = endArea
             .Taper = 1
             .HypExpT = 1
             .StuffingDensity = 0.16
