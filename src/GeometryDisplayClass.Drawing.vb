@@ -4,7 +4,7 @@ Partial Public Class GeometryDisplayClass
 
     Inherits System.Windows.Forms.Form
 
-#Region "Display EQ Voice Coils"
+#Region "Driver Drawing"
 
 
     Private Function DriverPosition(ByVal driver As Integer) As PointF
@@ -206,7 +206,7 @@ Partial Public Class GeometryDisplayClass
         Dim Counter As Integer
         Dim SelectionBoxStart As PointF
         Dim AngleHandle As PointF
-        Dim lenghtHandle As PointF
+        Dim LengthHandle As PointF
         Dim StartWidthHandle As PointF
         Dim EndWidthHandle As PointF
 
@@ -406,9 +406,9 @@ Partial Public Class GeometryDisplayClass
                 Dg.FillEllipse(Brushes.Red, AngleHandle.X - HandleSize, AngleHandle.Y - HandleSize, HandleSize * 2, HandleSize * 2)
 
                 'Length resize handle
-                lenghtHandle.X = ScaleDivide * (OriginPosition.X + ExteriorPositionFC.X + CSng(CType(Node.Tag, TLElement).Length * Math.Cos(Deg2Rad(Angle))))
-                lenghtHandle.Y = ScaleDivide * (OriginPosition.Y + ExteriorPositionFC.Y + CSng(CType(Node.Tag, TLElement).Length * Math.Sin(Deg2Rad(Angle))))
-                Dg.FillRectangle(Brushes.Red, lenghtHandle.X - HandleSize, lenghtHandle.Y - HandleSize, HandleSize * 2, HandleSize * 2)
+                LengthHandle.X = ScaleDivide * (OriginPosition.X + ExteriorPositionFC.X + CSng(CType(Node.Tag, TLElement).Length * Math.Cos(Deg2Rad(Angle))))
+                LengthHandle.Y = ScaleDivide * (OriginPosition.Y + ExteriorPositionFC.Y + CSng(CType(Node.Tag, TLElement).Length * Math.Sin(Deg2Rad(Angle))))
+                Dg.FillRectangle(Brushes.Red, LengthHandle.X - HandleSize, LengthHandle.Y - HandleSize, HandleSize * 2, HandleSize * 2)
 
                 'Start width resize handle
                 StartWidthHandle.X = ScaleDivide * (OriginPosition.X + CSng(ExteriorPositionFC.X + 0.5 * (CType(Node.Tag, TLElement).StartArea / TLGeometryEdit.Width) * Math.Sin(Deg2Rad(Angle))))

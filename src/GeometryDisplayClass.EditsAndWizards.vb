@@ -12,7 +12,7 @@ Imports System.Timers
 Partial Public Class GeometryDisplayClass
     Inherits System.Windows.Forms.Form
 
-#Region "Variables..."
+#Region "Types..."
 
     Public Delegate Sub SettingsUpdatedEventHandler(ByVal Sender As Object, ByVal e As SettingsUpdatedEventArgs)
     Public Delegate Sub TLParameterUpdatedEventHandler(ByVal Sender As Object, ByVal e As TLParameterUpdatedEventArgs)
@@ -426,7 +426,7 @@ Partial Public Class GeometryDisplayClass
 
     End Sub
 
-#Region "Contextmenus..."
+#Region "Boundary, Zoom, Driver and Tap..."
     ' Elements
     Private Sub OpenCheckBox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenCheckBox.CheckedChanged
         ' While SupressFormChangeDetection is True, checkbox changes leave the element alone.
@@ -466,7 +466,6 @@ Partial Public Class GeometryDisplayClass
         Dim TotalLength As Double
         TotalLength = TotalLength_Main()
 
-        ' to avoid bugs, 
         If (TotalLength < DriverSetupEdit.DriverPosition) Then
             DriverSetupEdit.DriverPosition = TotalLength
 

@@ -1,8 +1,6 @@
 Partial Public Class GeometryDisplayClass
     Inherits System.Windows.Forms.Form
 
-    'Form variables to be declared here
-
     Private Sub menuChoice(sender As Object, e As EventArgs)
         ' The menu item's Tag carries the action that the If chain below dispatches on.
         Dim Choice As MenuChoiceType = DirectCast(sender, ToolStripMenuItem).Tag
