@@ -386,7 +386,7 @@ Partial Public Class GeometryDisplayClass
 
             ' Indexes 0 to 3 map to Taper values 1 to 4; with no selection the index is -1 and the
             ' element is left unchanged.
-            If TaperTypeBox.SelectedIndex() >= 0 And TaperTypeBox.SelectedIndex() <= 3 Then
+            If TaperTypeBox.SelectedIndex >= 0 And TaperTypeBox.SelectedIndex <= 3 Then
 
                 Element.Taper = TaperTypeBox.SelectedIndex + 1
                 SelectedNode.Tag = Element
@@ -448,7 +448,7 @@ Partial Public Class GeometryDisplayClass
     Private Sub GeometryDisplayBox_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GeometryDisplayBox.Resize
 
         ' Keeps the same placement when the display box changes height.
-        CollapseButton.Location = New Point(0 + SplitContainer1.SplitterDistance - CollapseButton.Width, 25 + CInt((GeometryDisplayBox.Height - CollapseButton.Height) / 2))
+        CollapseButton.Location = New Point(SplitContainer1.SplitterDistance - CollapseButton.Width, 25 + CInt((GeometryDisplayBox.Height - CollapseButton.Height) / 2))
 
     End Sub
     Private Sub GeometryDisplayClass_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing

@@ -173,20 +173,20 @@ Partial Public Class GeometryDisplayClass
         Dim ContextMenuStripV As New ContextMenuStrip
 
         If IsNothing(SelectedNode) Then
-            Dim ToolStripMenu As ToolStripItem = ContextMenuStripV.Items.Add("Add Rear Element")
-            ToolStripMenu.Tag = MenuChoiceType.AddRearElement
-            AddHandler ToolStripMenu.Click, AddressOf menuChoice
-            Dim ToolStripMenu1 As ToolStripItem = ContextMenuStripV.Items.Add("Add Front Element")
-            ToolStripMenu1.Tag = MenuChoiceType.AddFrontElement
-            AddHandler ToolStripMenu1.Click, AddressOf menuChoice
+            Dim AddRearMenu As ToolStripItem = ContextMenuStripV.Items.Add("Add Rear Element")
+            AddRearMenu.Tag = MenuChoiceType.AddRearElement
+            AddHandler AddRearMenu.Click, AddressOf menuChoice
+            Dim AddFrontMenu As ToolStripItem = ContextMenuStripV.Items.Add("Add Front Element")
+            AddFrontMenu.Tag = MenuChoiceType.AddFrontElement
+            AddHandler AddFrontMenu.Click, AddressOf menuChoice
             ContextMenuStripV.Items.Add(New ToolStripSeparator)
-            Dim ToolStripMenu2 As ToolStripItem = ContextMenuStripV.Items.Add("Reset View")
-            ToolStripMenu2.Tag = MenuChoiceType.ResetView
-            AddHandler ToolStripMenu2.Click, AddressOf menuChoice
+            Dim ResetViewMenu As ToolStripItem = ContextMenuStripV.Items.Add("Reset View")
+            ResetViewMenu.Tag = MenuChoiceType.ResetView
+            AddHandler ResetViewMenu.Click, AddressOf menuChoice
         Else
-            Dim ToolStripMenu4 As ToolStripItem = ContextMenuStripV.Items.Add("Insert Element")
-            ToolStripMenu4.Tag = MenuChoiceType.InsertElement
-            AddHandler ToolStripMenu4.Click, AddressOf menuChoice
+            Dim InsertMenu As ToolStripItem = ContextMenuStripV.Items.Add("Insert Element")
+            InsertMenu.Tag = MenuChoiceType.InsertElement
+            AddHandler InsertMenu.Click, AddressOf menuChoice
 
             Dim CopyMenu As New ToolStripMenuItem("Copy Element")
             CopyMenu.ShortcutKeyDisplayString = "Ctrl+C"
@@ -229,12 +229,12 @@ Partial Public Class GeometryDisplayClass
             DeleteMenu.Tag = MenuChoiceType.DeleteElement
             AddHandler DeleteMenu.Click, AddressOf menuChoice
 
-            Dim ToolStripMenu3 As ToolStripItem = ContextMenuStripV.Items.Add("Add Branch")
-            ToolStripMenu3.Tag = MenuChoiceType.AddBranch
-            AddHandler ToolStripMenu3.Click, AddressOf menuChoice
+            Dim AddBranchMenu As ToolStripItem = ContextMenuStripV.Items.Add("Add Branch")
+            AddBranchMenu.Tag = MenuChoiceType.AddBranch
+            AddHandler AddBranchMenu.Click, AddressOf menuChoice
             ' A node that already has children cannot take another branch.
             If SelectedNode.Nodes.Count > 0 Then
-                ToolStripMenu3.Enabled = False
+                AddBranchMenu.Enabled = False
             End If
 
             ContextMenuStripV.Items.Add(New ToolStripSeparator)
@@ -286,9 +286,9 @@ Partial Public Class GeometryDisplayClass
             SplitMenu.Tag = MenuChoiceType.SplitElement
             AddHandler SplitMenu.Click, AddressOf menuChoice
 
-            Dim ToolStripMenu5 As ToolStripItem = ContextMenuStripV.Items.Add("Join Element")
-            ToolStripMenu5.Tag = MenuChoiceType.JoinElement
-            AddHandler ToolStripMenu5.Click, AddressOf menuChoice
+            Dim JoinMenu As ToolStripItem = ContextMenuStripV.Items.Add("Join Element")
+            JoinMenu.Tag = MenuChoiceType.JoinElement
+            AddHandler JoinMenu.Click, AddressOf menuChoice
 
             ContextMenuStripV.Items.Add(New ToolStripSeparator)
 

@@ -31,13 +31,11 @@ Partial Public Class GeometryDisplayClass
         Dim AreaRes As Double
         Dim CurAngle2 As Double
         Dim OppAngle2 As Double
-        Dim CurEleLength2 As Double
         Dim ShiftLength As Double
         Dim LengthTotal As Double
         Dim MouseDist As Double
         Dim HalfHeight As Double
         Dim Area As Double
-        Dim AreaRes2 As Double
 
         ' The pan is stored in pixels, so dividing by ScaleDivide puts it in model units alongside
         ' EleOffset. Every pixel comparison below multiplies the sum back by ScaleDivide.
@@ -221,9 +219,9 @@ Partial Public Class GeometryDisplayClass
                         CurAngle2 += 360
 
                     End If
-                    CurEleLength2 = Sqrt((MouseCurrentLocationS.X - ScaleDivide * (Origin.X + EleOffset.X)) ^ 2 + (MouseCurrentLocationS.Y - ScaleDivide * (Origin.Y + EleOffset.Y)) ^ 2) / ScaleDivide
+                    MouseDist = Sqrt((MouseCurrentLocationS.X - ScaleDivide * (Origin.X + EleOffset.X)) ^ 2 + (MouseCurrentLocationS.Y - ScaleDivide * (Origin.Y + EleOffset.Y)) ^ 2) / ScaleDivide
                     OppAngle2 = CurAngle2 - CType(SelectedNode.Tag, TLElement).Angle
-                    NewLength = CurEleLength2 * Cos(Deg2Rad(OppAngle2))
+                    NewLength = MouseDist * Cos(Deg2Rad(OppAngle2))
                     NewLength = ConvertLength(1, SettingsEdit.DisplayLengthUnit, NewLength)
                     LengthRes = 100 / 10 ^ SettingsEdit.DisplayLengthPrecision
                     NewLength = Round(NewLength / LengthRes, 0) * LengthRes
@@ -243,9 +241,9 @@ Partial Public Class GeometryDisplayClass
                         If My.Computer.Keyboard.ShiftKeyDown Then
                             ThisElement.EndArea = OriginalElement(ThisElement.Length)
                             NewArea = ConvertArea(1, SettingsEdit.DisplayAreaUnit, ThisElement.EndArea)
-                            AreaRes2 = 100 / 10 ^ SettingsEdit.DisplayAreaPrecision
-                            If NewArea <= AreaRes2 Then
-                                ThisElement.EndArea = ConvertArea(SettingsEdit.DisplayAreaUnit, 1, AreaRes2)
+                            AreaRes = 100 / 10 ^ SettingsEdit.DisplayAreaPrecision
+                            If NewArea <= AreaRes Then
+                                ThisElement.EndArea = ConvertArea(SettingsEdit.DisplayAreaUnit, 1, AreaRes)
                                 ThisElement.Length = PipeLength(OriginalElement.StartArea, OriginalElement.EndArea, OriginalElement.Length, ThisElement.EndArea, OriginalElement.Taper, OriginalElement.HypExpT)
                             End If
                             ThisElement.StartArea = OriginalElement.StartArea
@@ -255,9 +253,9 @@ Partial Public Class GeometryDisplayClass
                             ' taper.
                             ThisElement.StartArea = PipeArea(OriginalElement.EndArea, OriginalElement.StartArea, OriginalElement.Length, ThisElement.Length, OriginalElement.Taper, OriginalElement.HypExpT)
                             NewArea = ConvertArea(1, SettingsEdit.DisplayAreaUnit, ThisElement.StartArea)
-                            AreaRes2 = 100 / 10 ^ SettingsEdit.DisplayAreaPrecision
-                            If NewArea <= AreaRes2 Then
-                                ThisElement.StartArea = ConvertArea(SettingsEdit.DisplayAreaUnit, 1, AreaRes2)
+                            AreaRes = 100 / 10 ^ SettingsEdit.DisplayAreaPrecision
+                            If NewArea <= AreaRes Then
+                                ThisElement.StartArea = ConvertArea(SettingsEdit.DisplayAreaUnit, 1, AreaRes)
                                 ThisElement.Length = PipeLength(OriginalElement.EndArea, OriginalElement.StartArea, OriginalElement.Length, ThisElement.StartArea, OriginalElement.Taper, OriginalElement.HypExpT)
                             End If
                             ThisElement.EndArea = OriginalElement.EndArea
