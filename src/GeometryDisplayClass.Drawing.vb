@@ -271,8 +271,6 @@ Partial Public Class GeometryDisplayClass
         EndTop.Y = OriginPosition.Y + (ExteriorPositionFC.Y + CType(Node.Tag, TLElement).Length * Math.Sin(Deg2Rad(Angle)) + 0.5 * (CType(Node.Tag, TLElement).EndArea / TLGeometryEdit.Width) * Math.Cos(Deg2Rad(Angle)))
 
         'Define an array to hold the points for the filled perimeter
-        ShapePoints = New PointF(0) {}
-
         ' Taper kinds 2, 3 and 4 are sampled at 100 points along the length through the element's
         ' indexer. Every other kind is drawn as a straight-sided quadrilateral from its start and
         ' end areas.
