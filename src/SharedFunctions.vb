@@ -126,7 +126,8 @@ Public Module SharedFunctions
     ''' <summary>
     ''' The area at Position of a pipe that runs from StartArea to EndArea over Length: 1
     ''' parabolic (area linear), 2 exponential, 3 conical (root of the area linear), 4
-    ''' hyperbolic-exponential. Positions past Length carry the profile on.
+    ''' hyperbolic-exponential, measured from the narrow end. Positions past Length carry the
+    ''' profile on.
     ''' </summary>
     Public Function PipeArea(ByVal StartArea As Double, ByVal EndArea As Double, ByVal Length As Double, ByVal Position As Double, ByVal Taper As Integer, ByVal HypExpT As Double) As Double
         Dim Fraction As Double = Position / Length
@@ -136,6 +137,7 @@ Public Module SharedFunctions
             Case 3
                 Return (Math.Sqrt(StartArea) + (Math.Sqrt(EndArea) - Math.Sqrt(StartArea)) * Fraction) ^ 2
             Case 4
+                If EndArea < StartArea Then Return PipeArea(EndArea, StartArea, Length, Length - Position, Taper, HypExpT)
                 Dim y As Double = HypExpArgument(Math.Sqrt(EndArea / StartArea), HypExpT) * Fraction
                 Return StartArea * (Math.Cosh(y) + HypExpT * Math.Sinh(y)) ^ 2
             Case Else
@@ -153,6 +155,7 @@ Public Module SharedFunctions
             Case 3
                 Return Length * (Math.Sqrt(Area) - Math.Sqrt(StartArea)) / (Math.Sqrt(EndArea) - Math.Sqrt(StartArea))
             Case 4
+                If EndArea < StartArea Then Return Length - PipeLength(EndArea, StartArea, Length, Area, Taper, HypExpT)
                 Return Length * HypExpArgument(Math.Sqrt(Area / StartArea), HypExpT) / HypExpArgument(Math.Sqrt(EndArea / StartArea), HypExpT)
             Case Else
                 Return Length * (Area - StartArea) / (EndArea - StartArea)

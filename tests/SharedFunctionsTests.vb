@@ -38,6 +38,10 @@ Public Class SharedFunctionsTests
         Assert.Equal(2 * 0.09 / Math.Log(10), Element(2, 0.01, 0.1, 2).Volume, 9)
         Assert.Equal(2 * (0.01 + Math.Sqrt(0.001) + 0.1) / 3, Element(2, 0.01, 0.1, 3).Volume, 12)
         Assert.Equal(0.1, Element(2, 0.05, 0.05, 2).Volume, 12)
+        ' Hyp-Exp is measured from the narrow end, so an element that narrows is one that widens reversed.
+        Dim Narrower As TLElement = Element(2, 0.1, 0.01, 4, 0.5)
+        Assert.Equal(Element(2, 0.01, 0.1, 4, 0.5).Volume, Narrower.Volume, 12)
+        Assert.Equal(0.5, PipeLength(0.1, 0.01, 2, Narrower(0.5), 4, 0.5), 9)
     End Sub
 
     <Fact>
