@@ -710,6 +710,7 @@ Partial Public Class GeometryDisplayClass
         SUpperPipe = TLGeometryEdit.RearEnclosure.Nodes.Add("")
         SUpperPipe.Tag = UpperElement
 
+        SelectedNode = Nothing
         UpdateImage()
         SendValues()
 
@@ -798,6 +799,7 @@ Partial Public Class GeometryDisplayClass
         SUpperPipe = TLGeometryEdit.RearEnclosure.Nodes.Add("")
         SUpperPipe.Tag = TLElement
 
+        SelectedNode = Nothing
         UpdateImage()
         SendValues()
 
@@ -843,6 +845,7 @@ Partial Public Class GeometryDisplayClass
         SingleTL = TLGeometryEdit.RearEnclosure.Nodes.Add("")
         SingleTL.Tag = TLElement
 
+        SelectedNode = Nothing
         UpdateImage()
         SendValues()
 

@@ -12,12 +12,18 @@ Public Class EnclosureTests
         Using Program As New RunningProgram
             Dim Window As GeometryDisplayClass = Program.Enclosure
 
+            ' A wizard replaces the design, so the element selected before it is gone.
+            Program.Menu(MenuChoiceType.AddRearElement)
             Window.SealedToolStripMenuItem.PerformClick()
+            Assert.Equal("Element: No Selection", Program.Selection)
             Dim Box As TLElement = Program.Element("Rear.1")
             Assert.Equal(1, Program.Design.RearEnclosure.Nodes.Count)
             Assert.Equal(0.08 / ((0.707 / 0.4) ^ 2 - 1), Box.Volume, 9)
             Assert.False(Box.OpenEnd)
             Assert.Equal(Box.Length / 2, Program.Setup.DriverPosition, 9)
+            Program.Click(Left, X0 + 20, Y0 + 5)
+            Program.Enter(Window.LengthBox, "0.5")
+            Assert.Equal(0.5, Program.Element("Rear.1").Length, 12)
 
             Window.StraightToolStripMenuItem.PerformClick()
             Dim Straight As TLElement = Program.Element("Rear.1")
